@@ -1603,10 +1603,10 @@ Public Class clsSMWBM
 
 
 
-        ' The output goes next to the project file, with the last four characters dropped and
-        ' "_Out.csv" added. Example: Catchment.prj becomes Catchment_Out.csv.
+        ' The output goes next to the project file, with the extension dropped and
+        ' "_Out.csv" added. Example: Catchment.wbmi becomes Catchment_Out.csv.
         LenFilename = CShort(InStrRev(strProjectFileName, "\"))
-        ProjName = Left(strProjectFileName, LenFilename) & Mid(strProjectFileName, LenFilename + 1, Len(strProjectFileName) - (LenFilename + 4)) & "_Out.csv"
+        ProjName = Left(strProjectFileName, LenFilename) & Mid(strProjectFileName, LenFilename + 1, Len(strProjectFileName) - (LenFilename + Len(IO.Path.GetExtension(strProjectFileName)))) & "_Out.csv"
 
         'Outputs the SMWBM_Output to a file     
         On Error GoTo HandleOutputError
