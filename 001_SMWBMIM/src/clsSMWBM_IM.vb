@@ -210,7 +210,7 @@ Public Class clsSMWBM_IM
     ''' Indexes 0 to 16 of the model parameters, as mapped in GetParameters. Other indexes raise
     ''' IndexOutOfRangeException.
     ''' </summary>
-    Default WriteOnly Property Parameters(ByVal index As Integer) As Single
+    WriteOnly Property Parameters(ByVal index As Integer) As Single
         Set(ByVal value As Single)
             arrSMWBMPara(index) = value
         End Set

@@ -117,7 +117,7 @@ namespace SMWBM_ZENVIRIX.command
         HelpText = "Kc")]
         public string Kc { get; set; }
 
-        [Option("Eff", Default = 1.0d,  Required = false,
+        [Option("Eff", Default = "1.0",  Required = false,
         HelpText = "Irrigation Efficiency")]
         public string EFF { get; set; }
 

@@ -1,5 +1,6 @@
 namespace SMWBM_ZENVIRIX.command
 {
+    using CommandLine;
     using SMWBM.Common;
     using SMWBM_IM;
     using System;
@@ -51,7 +52,7 @@ namespace SMWBM_ZENVIRIX.command
             cmdRunParams.bUseExtendingIntervals = false;
             cmdRunParams.sngExtensionFactor = 1.2f;
             cmdRunParams.bStreamflowOnly = false;
-            cmdRunParams.MeasuredUnits = Utils.eUnits.Megalitres;
+            cmdRunParams.MeasuredUnits = Utils.eUnits.Megalitres_per_day;
 
             cmdSWMWBM_InputParams.RainFile = options.RainFile;
             cmdSWMWBM_InputParams.EvapFile = options.EvapFile;

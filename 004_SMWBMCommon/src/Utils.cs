@@ -5,11 +5,18 @@ namespace SMWBM.Common
 
         public enum eUnits
         {
-            LitresPerSecond,
-            LitresPerDay,
-            CubesPerSecond,
-            CubesPerDay,
-            MegaLitresPerDay
+            Litres_per_second,
+            Litres_per_day,
+            m3_per_second,
+            m3_per_day,
+            Megalitres_per_day,
+            MM_DAY,
+            HydroMetric,
+            LitresPerSecond = Litres_per_second,
+            LitresPerDay = Litres_per_day,
+            CubesPerSecond = m3_per_second,
+            CubesPerDay = m3_per_day,
+            MegaLitresPerDay = Megalitres_per_day
         }
 
         public static int MonthToInt(ref string MMM)
