@@ -305,7 +305,7 @@ namespace Steema.TeeChart.Drawing.GL
 					{
                         graphicsGL.FontOutlines = value;
 						graphicsGL.DeleteFonts();
-						this.Chart.Invalidate();
+						chart.Invalidate();
 					}
 			}
 		}
@@ -327,7 +327,7 @@ namespace Steema.TeeChart.Drawing.GL
 				{
 					graphicsGL.fontExtrusion = value;
 					graphicsGL.DeleteFonts();
-					this.Chart.Invalidate();
+					chart.Invalidate();
 				}
 			}
 		}
