@@ -17,7 +17,7 @@ Public Class frmKcMonthly
     Private Sub frmKcMonthly_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         dgvKcMonthly.Rows.Clear()
         For i = 0 To 11
-            dgvKcMonthly.Rows.Add(MonthName(i + 1), MainDoc.objSWMWBM_IM_InputParams.KcMonthly.Item(i))
+            dgvKcMonthly.Rows.Add(MonthName(i + 1), MainDoc.objSWMWBM_IM_InputParams.KcMonthly(i))
         Next
     End Sub
 
@@ -25,7 +25,7 @@ Public Class frmKcMonthly
         For i = 0 To 11
             ' Row i holds month i+1. The grid always has twelve rows, since adding and
             ' deleting rows is disabled.
-            MainDoc.objSWMWBM_IM_InputParams.KcMonthly.Item(i) = CStr(dgvKcMonthly.Rows(i).Cells("Kc").Value)
+            MainDoc.objSWMWBM_IM_InputParams.KcMonthly(i) = CStr(dgvKcMonthly.Rows(i).Cells("Kc").Value)
         Next
     End Sub
 

@@ -70,6 +70,7 @@ Public Class MainWindow
    Public Shared strExePath As String
 
    Private toolbarManager As ToolBarManager
+   Private bExiting As Boolean = False
 
 #Region "Windows API "
 
@@ -130,11 +131,11 @@ Public Class MainWindow
          Application.EnableVisualStyles()
          Application.DoEvents()
          strExePath = System.Reflection.Assembly.GetExecutingAssembly.Location
-         Dim I As Integer = strExePath.LastIndexOf("\")
+         Dim I As Integer = strExePath.LastIndexOf(IO.Path.DirectorySeparatorChar)
          ' Strips the file name from the exe path and appends the help file name, e.g.
          ' "C:\Apps\SMWBM.exe" becomes "C:\Apps\SMWBMHelp.chm".
          strHelpPath = strExePath.Remove(I, strExePath.Length - I) & _
-                       "\SMWBMHelp.chm"
+                       IO.Path.DirectorySeparatorChar & "SMWBMHelp.chm"
          InitializeComponent()
          ' Must follow InitializeComponent, because hlpprvMain is created there.
          hlpprvMain.HelpNamespace = strHelpPath
@@ -163,7 +164,7 @@ Public Class MainWindow
 
       Catch ex As Exception
          ' Any exception skips all remaining setup steps, but the form is still constructed.
-         MsgBox(ex)
+         MsgBox(ex.Message)
       End Try
 
    End Sub
@@ -177,8 +178,9 @@ Public Class MainWindow
    Private Sub frmMainWindow_Load(ByVal sender As System.Object, _
            ByVal e As System.EventArgs) Handles MyBase.Load
 
-      ' Close does not return early, so the rest of Load still runs after a failed check.
-      If (Not Licence.Check) Then Me.Close()
+      ' Close does not return early, so the rest of Load still runs after a failed check. It is
+      ' posted, as a window closed inside its own Load cannot then be shown (Mono throws).
+      If (Not Licence.Check) Then Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
       rev = Licence.GetRev()
       '----------------------------------------
       '--- Adds file assoc in registry
@@ -187,7 +189,7 @@ Public Class MainWindow
 
          'create/open key: Software\Classes
          Dim key As Microsoft.Win32.RegistryKey = _
-           .OpenSubKey("Software\\Classes", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree)
+           .CreateSubKey("Software\\Classes", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree)
 
          ' Declared as Object, hence the CType to String when creating the subkeys.
          Dim strExtension, strFileTypeKey, strFileTypeName As Object
@@ -219,11 +221,10 @@ Public Class MainWindow
 
             'notify windows about the new file extension (refreshes the registry).
             'shell32.dll SHChangeNotify( event ID, flags, item1, item2 )
-            SHChangeNotify(&H8000000, 0, 0, 0)
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then SHChangeNotify(&H8000000, 0, 0, 0)
          Catch ex As Exception
-            ' A missing Software\Classes key leaves key as Nothing. The first call then throws
-            ' here, and only this message is shown; loading goes on.
-            MsgBox(ex)
+            ' Only this message is shown; loading goes on.
+            MsgBox(ex.Message)
          End Try
       End With
 
@@ -291,6 +292,9 @@ Public Class MainWindow
 
    Private Sub ExitApp()
 
+      ' Application.Exit closes this window again, whose Closing handler comes back here: exit once.
+      If bExiting Then Exit Sub
+      bExiting = True
       Beep()
 
       ' True asks the document to prompt before saving, and this comes before the child windows

@@ -1,7 +1,7 @@
 Imports System.IO
 
 Imports SMWBM.Common
-Imports docSMWBMOutput
+Imports SMWBM_GUI.NorleNor.docSMWBMOutput
 
 Namespace NorleNor
 

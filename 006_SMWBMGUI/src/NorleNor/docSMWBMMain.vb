@@ -85,7 +85,7 @@ Public Class docSMWBMMain
     Private bInclMeasuredData As Boolean = False
     Private bValidContinuousMeasuredData As Boolean = False
     Private SMWBM As New clsSMWBM
-    Private SMWBMAlt As New ModelRunner
+    Private SMWBMAlt As New clsSMWBM
     Private SMWBM_IM As New clsSMWBM_IM
     Private strGUIVersion As String = ""
     Private arrFileTokens As ArrayList
@@ -125,9 +125,9 @@ Public Class docSMWBMMain
 
         If args.Length > 1 Then
             strProjFileName = args(1)
-            ' InStrRev returns 0 when there is no backslash, and Max keeps the length at 0 instead
+            ' InStrRev returns 0 when there is no directory separator, and Max keeps the length at 0 instead
             ' of -1. For example, "C:\data\a.wbmi" gives "C:\data", and "a.wbmi" gives "".
-            strProjFolder = Left(strProjFileName, Max(InStrRev(strProjFileName, "\") - 1, 0))
+            strProjFolder = Left(strProjFileName, Max(InStrRev(strProjFileName, IO.Path.DirectorySeparatorChar) - 1, 0))
         End If
     End Sub
 
@@ -327,7 +327,7 @@ RunError:
 
             'Process the model (run it now!)
             sngPercentComplete = -1.0
-            bSuccess = SMWBMAlt.Execute(Me.frmRun, AddressOf frmRun.UpdateProgressBar, AddressOf frmRun.UpdateTaskBar, AddressOf frmRun.UpdateProgressInfo, False, sngPercentComplete, False)
+            bSuccess = SMWBMAlt.Process(Me.frmRun, AddressOf frmRun.UpdateProgressBar, AddressOf frmRun.UpdateTaskBar, AddressOf frmRun.UpdateProgressInfo, False, sngPercentComplete, False)
 
             dEndTime = System.Environment.TickCount
             If Not bSuccess Then Exit Sub
@@ -857,9 +857,9 @@ CheckError:
         Dim strProjFileNoExt As String
 
         strProjFileName = strFileName
-        ' Keeps the file name after the last backslash, extension included. For example,
+        ' Keeps the file name after the last directory separator, extension included. For example,
         ' "C:\p\a.wbmi" gives "a.wbmi" for the window title.
-        strProjFileNoExt = Right(strFileName, Len(strFileName) - InStrRev(strFileName, "\"))
+        strProjFileNoExt = Right(strFileName, Len(strFileName) - InStrRev(strFileName, IO.Path.DirectorySeparatorChar))
 
         'Now get project details and set up GUI environment
         If Not Me.GetParasFromFile(Me.strProjFileName) Then
@@ -898,7 +898,7 @@ CheckError:
             ' strProjFile is ByRef, and ProjLoad passes strProjFileName, so an empty name becomes
             ' Project.wbmi in the current directory. Exit Function returns False, so ProjLoad
             ' loads the defaults and titles the window "New Project".
-            strProjFile = CurDir() & "\Project.wbmi"
+            strProjFile = CurDir() & IO.Path.DirectorySeparatorChar & "Project.wbmi"
             Exit Function
 
         Else
@@ -929,14 +929,14 @@ CheckError:
             End If
 
             'Get full path to project file
-            NewProjFolder = Left(strProjFile, InStrRev(strProjFile, "\") - 1)
+            NewProjFolder = Left(strProjFile, InStrRev(strProjFile, IO.Path.DirectorySeparatorChar) - 1)
             'Make sure this is the current working drive and directory
             ChDir(NewProjFolder)
             ' ChDir changes only the directory on its own drive. ChDrive then makes that drive
             ' current, so relative paths resolve under the project folder.
             ChDrive(Left(NewProjFolder, 1))
 
-            NewProjFolder = NewProjFolder & "\"
+            NewProjFolder = NewProjFolder & IO.Path.DirectorySeparatorChar
             Me.objSWMWBM_InputParams.ProjectFolder = NewProjFolder
 
             ' Every line is read into arrFileTokens and the file is closed before any parsing.
@@ -1308,8 +1308,8 @@ PrjFileError:
         Else
             ' The default log is Model.log in the project folder, e.g. C:\p\a.wbmi gives
             ' C:\p\Model.log.
-            Me.strProjFolder = Left(Me.strProjFileName, InStrRev(Me.strProjFileName, "\") - 1)
-            Me.objRunParams.strLogFile = Me.strProjFolder & "\Model.log"
+            Me.strProjFolder = Left(Me.strProjFileName, InStrRev(Me.strProjFileName, IO.Path.DirectorySeparatorChar) - 1)
+            Me.objRunParams.strLogFile = Me.strProjFolder & IO.Path.DirectorySeparatorChar & "Model.log"
             Me.objRunParams.bLogRunDetails = False
             Me.objRunParams.bLogStats = False
         End If
@@ -1357,7 +1357,7 @@ PrjFileError:
             strProjFileName = objFileOptDlg.FileName
             'Reset GUI Title to show Project file name
             Dim strProjFileNoExt As String
-            strProjFileNoExt = Right(strProjFileName, Len(strProjFileName) - InStrRev(strProjFileName, "\"))
+            strProjFileNoExt = Right(strProjFileName, Len(strProjFileName) - InStrRev(strProjFileName, IO.Path.DirectorySeparatorChar))
             Me.MainWin.Text = strGUIVersion & strProjFileNoExt
             ' The user has just chosen a file, so the save goes ahead without asking again.
             bNeedPrompt = False
@@ -1608,7 +1608,7 @@ PrjFileError:
         Me.nrmUtils.SaveFrmPosToRegistry(Me.frmInput, Me.strSMWBMInputRegKey)
         Me.nrmUtils.SaveFrmPosToRegistry(Me.frmRun, Me.strSMWBMRunRegKey)
         'Save the default form positions in the registry
-        Me.docOutput.SaveDefaultFrmPos()
+        Me.docOutput.SaveDefaultFrmPos(Me.docOutput.GetForm(FormType.TimeSeries))
     End Sub
 
     ' Initialises GUI form positions, sizes and states to default values

@@ -18,8 +18,8 @@ Namespace NorleNor
         Public ViewList As New ArrayList
         Private nrmUtils As New nrmUtilsClass
         Private frmTimeSeries As frmTimeSeriesGraph
-        Public docMain As SMWBM_GUI.docSMWBMMain
-        Private MainWin As SMWBM_GUI.MainWindow
+        Public docMain As SMWBM_GUI.NorleNor.docSMWBMMain
+        Private MainWin As SMWBM_GUI.NorleNor.MainWindow
 
         Public OutputOptions As New clsOutputOptions
 
@@ -27,7 +27,7 @@ Namespace NorleNor
         ''' The ViewList parameter shadows the public field, so the form is added to the caller's
         ''' list, not to Me.ViewList.
         ''' </summary>
-        Public Sub New(ByVal Doc As SMWBM_GUI.docSMWBMMain, ByVal Parent As SMWBM_GUI.MainWindow, _
+        Public Sub New(ByVal Doc As SMWBM_GUI.NorleNor.docSMWBMMain, ByVal Parent As SMWBM_GUI.NorleNor.MainWindow, _
             ByRef ViewList As System.Collections.ArrayList)
 
             MainWin = Parent
@@ -133,7 +133,7 @@ Namespace NorleNor
         End Sub
 
         Public Sub UpdateOutputData(ByRef resultsSimulatedFlow As SMWBMResults, _
-                                    ByRef resultsMeasuredFlow As SMWBMResults)
+                                    Optional ByRef resultsMeasuredFlow As SMWBMResults = Nothing)
 
             frmTimeSeries.UpdateGraph(resultsSimulatedFlow, resultsMeasuredFlow)
         End Sub
@@ -238,9 +238,9 @@ Namespace NorleNor
         ''' <summary>
         ''' Form types without a case return Nothing.
         ''' </summary>
-        Public Function GetForm(ByVal eForm As SMWBM_GUI.docSMWBMMain.FormType) As Form
+        Public Function GetForm(ByVal eForm As SMWBM_GUI.NorleNor.docSMWBMMain.FormType) As Form
             Select Case eForm
-                Case SMWBM_GUI.docSMWBMMain.FormType.TimeSeries
+                Case SMWBM_GUI.NorleNor.docSMWBMMain.FormType.TimeSeries
                     Return frmTimeSeries
             End Select
         End Function

@@ -141,12 +141,12 @@ Partial Public Class frmSMWBMInput
                     If dlgInfo.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
 
                         ' Extract the project folder from the selected file
-                        strProjFolder = Strings.Left(dlgOpen.FileName, (InStrRev(dlgOpen.FileName, "\")))
+                        strProjFolder = Strings.Left(dlgOpen.FileName, (InStrRev(dlgOpen.FileName, IO.Path.DirectorySeparatorChar)))
                         ' Display the project folder in the form
                         txtboxProjFolder.Text = strProjFolder
 
                         ' Display the selected data filename without the full path in the form
-                        Dim strShortFilename As String = Strings.Right(dlgOpen.FileName, (dlgOpen.FileName.Length - InStrRev(dlgOpen.FileName, "\")))
+                        Dim strShortFilename As String = Strings.Right(dlgOpen.FileName, (dlgOpen.FileName.Length - InStrRev(dlgOpen.FileName, IO.Path.DirectorySeparatorChar)))
                         'and display it in the appropriate textbox
                         cTextBox.Text = strShortFilename
 
@@ -163,10 +163,10 @@ Partial Public Class frmSMWBMInput
 
         Dim objTBox As TextBox = sender
 
-        ' strProjFolder ends in a backslash, so plain concatenation forms the full path.
+        ' strProjFolder ends in a directory separator, so plain concatenation forms the full path.
         If Not (File.Exists(strProjFolder & objTBox.Text)) Then
             ' Can't find the file: is it in the Current Folder perhaps?
-            Dim strTestFolder As String = CurDir() & "\" & objTBox.Text
+            Dim strTestFolder As String = CurDir() & IO.Path.DirectorySeparatorChar & objTBox.Text
             ' Fallback: look for a file of the same name in the process's current directory.
             If File.Exists(strTestFolder) Then
                 ' Yes the file is in the same folder as the User-Interface!
@@ -619,11 +619,11 @@ ExitLeaveSub:
 
         txtboxProjFolder.Text = objInputParams.ProjectFolder
         ' Display the selected data filename without the full path in the form
-        Dim strShortFilename As String = Strings.Right(objInputParams.RainFile, (objInputParams.RainFile.Length - InStrRev(objInputParams.RainFile, "\")))
-        ' Only the part after the last backslash is shown. A name with no backslash is shown
+        Dim strShortFilename As String = Strings.Right(objInputParams.RainFile, (objInputParams.RainFile.Length - InStrRev(objInputParams.RainFile, IO.Path.DirectorySeparatorChar)))
+        ' Only the part after the last directory separator is shown. A name with none is shown
         ' whole, because InStrRev returns 0.
         txtboxRainFile.Text = strShortFilename
-        strShortFilename = Strings.Right(objInputParams.EvapFile, (objInputParams.EvapFile.Length - InStrRev(objInputParams.EvapFile, "\")))
+        strShortFilename = Strings.Right(objInputParams.EvapFile, (objInputParams.EvapFile.Length - InStrRev(objInputParams.EvapFile, IO.Path.DirectorySeparatorChar)))
         txtboxEvapFile.Text = strShortFilename
 
         ' Setting Text in code does not raise Leave, so ST2 has to be copied here explicitly.

@@ -340,11 +340,11 @@ Public Class frmSMWBMRun
     Private Sub txtboxFlowFile_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim txtboxTemp As TextBox = sender
         If Not System.IO.File.Exists(txtboxTemp.Text) Then
-            ' InStrRev returns 0 when there is no backslash, so the whole text is kept, e.g.
+            ' InStrRev returns 0 when there is no directory separator, so the whole text is kept, e.g.
             ' "C:\data\flow.csv" gives "flow.csv".
-            Dim strBasename As String = Strings.Right(txtboxTemp.Text, txtboxTemp.Text.Length - InStrRev(txtboxTemp.Text, "\"))
+            Dim strBasename As String = Strings.Right(txtboxTemp.Text, txtboxTemp.Text.Length - InStrRev(txtboxTemp.Text, IO.Path.DirectorySeparatorChar))
             ' The fallback looks in the process's current directory.
-            Dim strDocFile As String = CurDir() & "\" & strBasename
+            Dim strDocFile As String = CurDir() & IO.Path.DirectorySeparatorChar & strBasename
 
             If Not System.IO.File.Exists(strDocFile) Then
                 txtboxTemp.ForeColor = Color.Red

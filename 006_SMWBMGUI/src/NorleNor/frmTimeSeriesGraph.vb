@@ -370,7 +370,7 @@ Public Class frmTimeSeriesGraph
 
 
     Private Sub frmTimeSeriesGraph_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        Dim NewChartSize As Drawing.Size
+        Dim NewChartSize As System.Drawing.Size
         ' Form.Size includes the frame and caption, so the fixed offsets shrink the chart to
         ' roughly the client area.
         NewChartSize = Me.Size
