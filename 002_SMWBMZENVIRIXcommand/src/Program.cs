@@ -219,8 +219,12 @@ namespace SMWBM_ZENVIRIX.command
             objArrayList.Add(cmdSWMWBM_IM_InputParams.irrStart.ToString());
             objArrayList.Add("SeasonEnd");
             objArrayList.Add(cmdSWMWBM_IM_InputParams.irrEnd.ToString());
+            objArrayList.Add("CropCoefficientType");
+            objArrayList.Add(cmdSWMWBM_IM_InputParams.KcType);
             objArrayList.Add("CropCoefficient");
             objArrayList.Add(cmdSWMWBM_IM_InputParams.Kc.ToString());
+            objArrayList.Add("CropCoefficientMonthly");
+            objArrayList.AddRange(cmdSWMWBM_IM_InputParams.KcMonthly);
             objArrayList.Add("WiltingPoint");
             objArrayList.Add(cmdSWMWBM_IM_InputParams.WP.ToString());
             objArrayList.Add("EfficiencyFactor");

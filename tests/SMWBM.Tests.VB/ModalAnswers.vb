@@ -55,8 +55,21 @@ Friend Class ModalAnswers
                 frm.DialogResult = DialogResult.Cancel
             End If
         ElseIf DialogActions.Count > 0 Then
-            DialogActions.Dequeue()(frm)
+            frm.BeginInvoke(DialogActions.Dequeue(), frm)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Clicks a control of a window that is made but not shown, where PerformClick does nothing.
+    ''' </summary>
+    Public Shared Sub Click(ByVal ctl As Control)
+        GetType(Control).GetMethod("OnClick", Flags).Invoke(ctl, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Types text into a box of a window that is not shown, then leaves the box.</summary>
+    Public Shared Sub Enter(ByVal txtbox As TextBox, ByVal strText As String)
+        txtbox.Text = strText
+        GetType(Control).GetMethod("OnLeave", Flags).Invoke(txtbox, {EventArgs.Empty})
     End Sub
 
     ''' <summary>Runs the message loop until bDone is true or the time is up.</summary>

@@ -32,6 +32,9 @@ namespace SMWBM.Tests
             string[] project = File.ReadAllLines(Path.Combine(dir, "p1.wbmi"));
             Assert.Equal("rain.csv", project[2]);
             Assert.Equal("0.8", project[System.Array.IndexOf(project, "EfficiencyFactor") + 1]);
+            // The Kc lines as the GUI reads them: type, value, then the twelve months.
+            Assert.Equal(new[] { "SeasonEnd", "Mar", "CropCoefficientType", "FIX", "CropCoefficient", "1.0", "CropCoefficientMonthly" },
+                project.Skip(System.Array.IndexOf(project, "SeasonEnd")).Take(7));
 
             float amount = Amount(output, "1 in 10 years irrigation amount");
             Assert.True(amount > 0);
@@ -45,6 +48,8 @@ namespace SMWBM.Tests
             string twelve = Cmd(dir, "--ProjName=m12 " + Site + " --Kc=1,1,1,1,1,1,0.5,0.5,0.5,1,1,1 --StartDate=1/1/2000 --EndDate=31/12/2001");
             Assert.Contains("SMWBM IM run finished successfully", twelve);
             Assert.True(File.Exists(Path.Combine(dir, "m12_Zenvirix_Out.csv")));
+            string[] project = File.ReadAllLines(Path.Combine(dir, "m12.wbmi"));
+            Assert.Equal("0.5", project[System.Array.IndexOf(project, "CropCoefficientMonthly") + 7]);
 
             string three = Cmd(dir, "--ProjName=m3 " + Site + " --Kc=1,2,3 --StartDate=1/1/2000 --EndDate=31/12/2001");
             Assert.Contains("--Kc error, should be either Fix value or Monthly values", three);

@@ -409,9 +409,9 @@ RunError:
             End If
 
             ' The twelve monthly values go into slots 12 to 23, so IM_Parameters must hold at
-            ' least 24 entries.
+            ' least 24 entries. A month left blank (as with a fixed Kc) goes as 0.
             For i As Integer = 0 To 11
-                Me.SMWBM_IM.IM_Parameters(12 + i) = objSWMWBM_IM_InputParams.KcMonthly(i)
+                Me.SMWBM_IM.IM_Parameters(12 + i) = Val(objSWMWBM_IM_InputParams.KcMonthly(i))
             Next
             ' The handler is re-armed to RunError so that model-run errors get the general
             ' message.
@@ -526,7 +526,7 @@ runIMError:
             End If
 
             For i As Integer = 0 To 11
-                Me.SMWBM_IM.IM_Parameters(12 + i) = objSWMWBM_IM_InputParams.KcMonthly(i)
+                Me.SMWBM_IM.IM_Parameters(12 + i) = Val(objSWMWBM_IM_InputParams.KcMonthly(i))
             Next
             On Error GoTo RunError
 
@@ -613,11 +613,11 @@ runIMError:
     Private Function CheckInputOutputFiles(ByRef extension As String) As Boolean
         Dim bSuccess As Boolean = True
         Dim strError As String
-        ' The output path is the project path with its extension replaced by "_Zenvirix_Out.csv", e.g.
-        ' C:\p\a.wbmi gives C:\p\a_Zenvirix_Out.csv. A name without "." makes the length -1, and Left
-        ' raises before the handler below is armed.
+        ' The output path is the project path with its extension replaced by the given ending, e.g.
+        ' C:\p\a.wbmi and "_Zenvirix_Out.csv" give C:\p\a_Zenvirix_Out.csv. A name without "." makes
+        ' the length -1, and Left raises before the handler below is armed.
         Dim strIMOutFile As String = Left(strProjFileName, InStrRev(strProjFileName, ".") - 1)
-        strIMOutFile = strIMOutFile & "_Zenvirix_Out.csv"
+        strIMOutFile = strIMOutFile & extension
 
         If Not IO.File.Exists(objSWMWBM_InputParams.RainFile) Then
             'Rainfall file doesn't exist
