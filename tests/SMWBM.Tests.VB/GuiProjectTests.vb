@@ -106,6 +106,29 @@ Public Class GuiProjectTests
     End Sub
 
     <Fact>
+    Public Sub DataFileDialogReadsTheFileAsItsDelimiterAndStartLineSayAndAllowsOkOnlyForADateAndValue()
+        Dim strFile As String = Path.Combine(ModelTests.DataFolder(), "semi.csv")
+        File.WriteAllLines(strFile, {"Date;Rain", "2000-01-01;1.5", "2000-01-02;0"})
+        Using objAnswers As New ModalAnswers
+            Dim dlg As New OpenDataFileDlg(New clsDataFile(strFile, clsDataFile.FileDataType.Rain))
+            Assert.True(dlg.bInitialisedOK)
+            Assert.Equal("Fail", dlg.txtboxDateVerficiation.Text)
+            Assert.False(dlg.btnOk.Enabled)
+
+            dlg.rdoSemiColon.Checked = True
+            Assert.Equal("Date", dlg.txtboxDateSample.Text)
+            dlg.nudStartLine.Value = 2
+            Assert.Equal({"01/01/2000", "Success", "1.5", "Success"}, {dlg.txtboxDateSample.Text, dlg.txtboxDateVerficiation.Text, dlg.txtboxDataSample.Text, dlg.txtboxDataVerficiation.Text})
+            Assert.True(dlg.btnOk.Enabled)
+
+            dlg.nudData.Value = 3
+            Assert.Equal("Fail", dlg.txtboxDataVerficiation.Text)
+            Assert.False(dlg.btnOk.Enabled)
+            Assert.Empty(objAnswers.Messages)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ProjectFilesMissingShortOrOlderGiveTheirMessagesAndDefaults()
         Dim strDir As String = ProjectFolder()
         Dim arrLines() As String = File.ReadAllLines(Path.Combine(strDir, "p1.wbmi"))
