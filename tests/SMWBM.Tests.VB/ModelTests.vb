@@ -55,18 +55,23 @@ Public Class ModelTests
         Return objModel
     End Function
 
-    <Fact>
-    Public Sub NaturalModelWritesOneResultLinePerDay()
-        Dim strDir As String = DataFolder()
+    Private Function NewNaturalModel(ByVal strDir As String, ByVal strProject As String, ByVal dttmStart As Date, ByVal dttmEnd As Date) As SMWBM.clsSMWBM
         Dim objModel As New SMWBM.clsSMWBM
         objModel.RainFileName = Path.Combine(strDir, "rain.csv")
         objModel.EvapFileName = Path.Combine(strDir, "evap.csv")
-        objModel.ProjectFileName = Path.Combine(strDir, "nat.wbmi")
-        objModel.StartDateTime = New Date(2001, 1, 1)
-        objModel.EndDateTime = New Date(2001, 12, 31)
+        objModel.ProjectFileName = Path.Combine(strDir, strProject)
+        objModel.StartDateTime = dttmStart
+        objModel.EndDateTime = dttmEnd
         For i As Integer = 0 To 16
             objModel(i) = arrSoil(i)
         Next
+        Return objModel
+    End Function
+
+    <Fact>
+    Public Sub NaturalModelWritesOneResultLinePerDay()
+        Dim strDir As String = DataFolder()
+        Dim objModel As SMWBM.clsSMWBM = NewNaturalModel(strDir, "nat.wbmi", New Date(2001, 1, 1), New Date(2001, 12, 31))
 
         Assert.True(objModel.Process(Nothing, AddressOf UpdateProgressBar, AddressOf UpdateTaskBar, AddressOf UpdateProgressInfo, False, -1, False))
 
@@ -85,12 +90,7 @@ Public Class ModelTests
     <Fact>
     Public Sub NaturalModelStopsWhenTheDataEndBeforeTheRun()
         Dim strDir As String = DataFolder()
-        Dim objModel As New SMWBM.clsSMWBM
-        objModel.RainFileName = Path.Combine(strDir, "rain.csv")
-        objModel.EvapFileName = Path.Combine(strDir, "evap.csv")
-        objModel.ProjectFileName = Path.Combine(strDir, "late.wbmi")
-        objModel.StartDateTime = New Date(2009, 1, 1)
-        objModel.EndDateTime = New Date(2010, 6, 30)
+        Dim objModel As SMWBM.clsSMWBM = NewNaturalModel(strDir, "late.wbmi", New Date(2009, 1, 1), New Date(2010, 6, 30))
 
         Assert.False(objModel.Process(Nothing, AddressOf UpdateProgressBar, AddressOf UpdateTaskBar, AddressOf UpdateProgressInfo, False, -1, False))
         Assert.Contains("File checks failed!", lstTask)
