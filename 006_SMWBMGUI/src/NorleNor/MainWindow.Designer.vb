@@ -480,7 +480,6 @@ Partial Class MainWindow
       Me.ClientSize = New System.Drawing.Size(1144, 728)
       Me.Controls.Add(Me.toolbarNormal)
       Me.Controls.Add(Me.statusBar1)
-      Me.Controls.Add(Me.mdiClient1)
       Me.hlpprvMain.SetHelpString(Me, "")
       Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
       Me.IsMdiContainer = True

@@ -674,7 +674,7 @@ CheckError:
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
-        strResultFile = Left(strProjFileName, InStrRev(strProjFileName, ".") - 1)
+        strResultFile = IO.Path.ChangeExtension(strProjFileName, Nothing)
         strResultFile = strResultFile & "_Zenvirix_Out.csv"
 
         'Make sure result file can be used and exists
@@ -1308,7 +1308,7 @@ PrjFileError:
         Else
             ' The default log is Model.log in the project folder, e.g. C:\p\a.wbmi gives
             ' C:\p\Model.log.
-            Me.strProjFolder = Left(Me.strProjFileName, InStrRev(Me.strProjFileName, IO.Path.DirectorySeparatorChar) - 1)
+            Me.strProjFolder = Left(Me.strProjFileName, Max(InStrRev(Me.strProjFileName, IO.Path.DirectorySeparatorChar) - 1, 0))
             Me.objRunParams.strLogFile = Me.strProjFolder & IO.Path.DirectorySeparatorChar & "Model.log"
             Me.objRunParams.bLogRunDetails = False
             Me.objRunParams.bLogStats = False

@@ -1,0 +1,176 @@
+Imports System.Drawing
+Imports System.Globalization
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports SMWBM.Common
+Imports SMWBM_GUI.NorleNor
+Imports Steema.TeeChart
+Imports Steema.TeeChart.Styles
+Imports Xunit
+
+''' <summary>
+''' Results, output options, the graph window, printing, the windows, help and exit, driven through
+''' the handlers of the menus, toolbar and buttons of a MainWindow that is made but not shown.
+''' </summary>
+Public Class GuiOutputTests
+
+    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
+
+    ''' <summary>A control or field of a form, by name (the designer's controls are Friend).</summary>
+    Private Shared Function Member(ByVal obj As Object, ByVal strName As String) As Object
+        Dim objProp As PropertyInfo = obj.GetType().GetProperty(strName, Flags)
+        If objProp IsNot Nothing Then Return objProp.GetValue(obj)
+        Return obj.GetType().GetField(strName, Flags).GetValue(obj)
+    End Function
+
+    ''' <summary>Raises an event of a control or menu the way Windows Forms does, through its On... method.</summary>
+    Private Shared Sub Raise(ByVal obj As Object, ByVal strMethod As String, ByVal e As EventArgs)
+        obj.GetType().GetMethod(strMethod, Flags).Invoke(obj, {e})
+    End Sub
+
+    Private Shared Function GraphWindow(ByVal doc As docSMWBMMain) As frmTimeSeriesGraph
+        Return CType(doc.docOutput.GetForm(docSMWBMMain.FormType.TimeSeries), frmTimeSeriesGraph)
+    End Function
+
+    ''' <summary>How many pixels of the given colour the chart paints.</summary>
+    Private Shared Function Pixels(ByVal objChart As TChart, ByVal colLine As Color) As Integer
+        Using bmp As New Bitmap(objChart.Width, objChart.Height)
+            objChart.DrawToBitmap(bmp, New Rectangle(0, 0, bmp.Width, bmp.Height))
+            For x As Integer = 0 To bmp.Width - 1
+                For y As Integer = 0 To bmp.Height - 1
+                    If bmp.GetPixel(x, y).ToArgb() = colLine.ToArgb() Then Pixels += 1
+                Next
+            Next
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Fills the input window as a project does (the data files by their full paths), names the project
+    ''' p1.wbmi in strDir, and writes the results of the irrigation model run on the same values there.
+    ''' </summary>
+    Private Shared Function SetUpProjectWithResults(ByVal doc As docSMWBMMain, ByVal strDir As String) As SMWBM_IM_InputParams
+        Dim objIn As New SMWBM_InputParams With {.AreaUnits = 10, .POW = 2, .SL = 20, .ST = 150, .FT = 2, .AI = 0.5,
+            .Zmin = 10, .Zmax = 200, .PI = 1.5, .R = 0.5, .DIV = 0.5, .TL = 1, .GL = 5, .AA = 0.1, .BB = 0.2, .RainFile = "", .EvapFile = ""}
+        Dim objIM As New SMWBM_IM_InputParams With {.PAW = "100", .AD = "60", .CD = "50", .WP = "20", .PAR = "20", .AppD = "4",
+            .RT = "5", .irrStart = "Oct", .irrEnd = "Mar", .Kc = "1", .EFF = "0.8", .KcType = "FIX"}
+        doc.frmInput.SetFormValues(objIn)
+        doc.frmInput.SetFormValues(objIM)
+        CType(Member(doc.frmInput, "txtboxRainFile"), TextBox).Text = Path.Combine(strDir, "rain.csv")
+        CType(Member(doc.frmInput, "txtboxEvapFile"), TextBox).Text = Path.Combine(strDir, "evap.csv")
+        doc.strProjFileName = Path.Combine(strDir, "p1.wbmi")
+
+        Dim objModel As New SMWBM_IM.clsSMWBM_IM
+        objModel.RainFileName = Path.Combine(strDir, "rain.csv")
+        objModel.EvapFileName = Path.Combine(strDir, "evap.csv")
+        objModel.ProjectFileName = doc.strProjFileName
+        objModel.StartDateTime = New Date(2000, 1, 1)
+        objModel.EndDateTime = New Date(2004, 12, 31)
+        Dim arrSoil() As Single = {objIn.AreaUnits, objIn.POW, objIn.SL, objIn.ST, objIn.FT, objIn.AI, objIn.Zmin, objIn.Zmax, objIn.PI,
+            objIn.R, objIn.DIV, objIn.TL, objIn.GL, objIn.LAG, objIn.QOBS * 0.001! / objIn.AreaUnits, objIn.AA, objIn.BB}
+        ' PAW, AD, CD, PAR, AppD, RT, Oct to Mar, Kc, WP, EFF, fixed Kc.
+        Dim arrIM() As Single = {100, 60, 50, 20, 4, 5, 9, 2, 1, 20, 0.8, 0}
+        For i As Integer = 0 To 16
+            objModel.Parameters(i) = arrSoil(i)
+        Next
+        For i As Integer = 0 To arrIM.Length - 1
+            objModel.IM_Parameters(i) = arrIM(i)
+        Next
+        Assert.True(objModel.Process(Nothing, Function(a, b) True, Function(s) True, Function(s) True, False, -1, False))
+        Return objIM
+    End Function
+
+    ''' <summary>A MainWindow whose project has a run's results, read by Output > Create Output.</summary>
+    Private Shared Function MainWindowWithResults(ByVal strDir As String) As MainWindow
+        Dim frmMain As New MainWindow
+        SetUpProjectWithResults(GuiTests.GetDocument(frmMain), strDir)
+        CType(Member(frmMain, "MenuOutputCreateOutput"), MenuItem).PerformClick()
+        Return frmMain
+    End Function
+
+    <Fact>
+    Public Sub WindowMenuCascadesTheWindowsAndRestoresTheirDefaultPlaces()
+        Using objAnswers As New ModalAnswers
+            Using frmMain As New MainWindow
+                Dim doc As docSMWBMMain = GuiTests.GetDocument(frmMain)
+                Dim frmGraph As Form = GraphWindow(doc)
+                CType(Member(frmMain, "MenuWinRestore"), MenuItem).PerformClick()
+                Assert.Equal(New Rectangle(0, 0, 1172, 1036), frmMain.Bounds)
+                Assert.Equal(New Point(0, 0), doc.frmInput.Location)
+                Assert.Equal(New Point(0, 340), doc.frmRun.Location)
+                Assert.Equal(New Rectangle(600, 0, 552, 339), frmGraph.Bounds)
+
+                CType(Member(frmMain, "MenuItemCascade"), MenuItem).PerformClick()
+                Dim arrPlaces = frmMain.MdiChildren.Select(Function(f) f.Location).ToList()
+                Assert.Equal(3, arrPlaces.Distinct().Count())
+                Assert.All(arrPlaces, Sub(p) Assert.Equal(p.X, p.Y))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WindowPlacesAreKeptInTheRegistryAndRestoredAtTheNextStart()
+        Dim rectGraph As Rectangle, ptInput As Point, ptMain As Point
+        Using objAnswers As New ModalAnswers
+            Using frmMain As New MainWindow
+                Dim doc As docSMWBMMain = GuiTests.GetDocument(frmMain)
+                frmMain.Location += New Size(7, 9)
+                doc.frmInput.Location += New Size(11, 13)
+                GraphWindow(doc).Bounds = New Rectangle(GraphWindow(doc).Location + New Size(17, 19), GraphWindow(doc).Size + New Size(23, 29))
+                ptMain = frmMain.Location
+                ptInput = doc.frmInput.Location
+                rectGraph = GraphWindow(doc).Bounds
+            End Using
+            Using frmMain As New MainWindow
+                Dim doc As docSMWBMMain = GuiTests.GetDocument(frmMain)
+                Assert.Equal(ptMain, frmMain.Location)
+                Assert.Equal(ptInput, doc.frmInput.Location)
+                Assert.Equal(rectGraph, GraphWindow(doc).Bounds)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ViewMenuHidesAndShowsTheToolbarAndStatusBarAndTheWindowsAreaFollows()
+        Using objAnswers As New ModalAnswers
+            Using frmMain As New MainWindow
+                Dim ctlClient As MdiClient = frmMain.Controls.OfType(Of MdiClient).Single()
+                Dim nHeight As Integer = ctlClient.Height
+                For Each objBar In {New With {.strMenu = "MenuItemToolbar", .strBar = "toolbarNormal"},
+                                    New With {.strMenu = "MenuItemStatusbar", .strBar = "statusBar1"}}
+                    Dim mnuView As MenuItem = CType(Member(frmMain, objBar.strMenu), MenuItem)
+                    Dim nBar As Integer = CType(Member(frmMain, objBar.strBar), Control).Height
+                    mnuView.PerformClick()
+                    Assert.False(mnuView.Checked)
+                    Assert.Equal(nHeight + nBar, ctlClient.Height)
+                    mnuView.PerformClick()
+                    Assert.True(mnuView.Checked)
+                    Assert.Equal(nHeight, ctlClient.Height)
+                Next
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HelpTopicsReportTheMissingHelpFileAndAboutShowsTheVersions()
+        Using objAnswers As New ModalAnswers
+            Using frmMain As New MainWindow
+                objAnswers.Messages.Clear()
+                For Each strItem As String In {"MenuHelpContents", "MenuHelpIndex", "MenuHelpSearch"}
+                    CType(Member(frmMain, strItem), MenuItem).PerformClick()
+                Next
+                Assert.Equal(3, objAnswers.Messages.Count)
+                Assert.All(objAnswers.Messages, Sub(s) Assert.Contains("The help file cannot be found", s))
+
+                CType(Member(frmMain, "MenuItemAbout"), MenuItem).PerformClick()
+                Dim strAbout As String = objAnswers.Messages(3)
+                Dim strExe As String = GetType(MainWindow).Assembly.Location
+                Assert.StartsWith(frmMain.strAbout, strAbout)
+                Assert.Contains(GetType(MainWindow).Assembly.GetName().Version.ToString() & ", " & File.GetLastWriteTime(strExe).ToString(), strAbout)
+                Assert.Contains(New SMWBM.clsSMWBM().GetVersion(), strAbout)
+                Assert.Contains(New SMWBM_IM.clsSMWBM_IM().GetVersion(), strAbout)
+            End Using
+        End Using
+    End Sub
+
+End Class
