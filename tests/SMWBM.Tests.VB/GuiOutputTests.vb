@@ -89,6 +89,91 @@ Public Class GuiOutputTests
     End Function
 
     <Fact>
+    Public Sub CreateOutputFillsTheTimeSeriesGraphFromTheRunsResultsAndResetOutputEmptiesIt()
+        Dim strDir As String = ModelTests.DataFolder()
+        Using objAnswers As New ModalAnswers
+            Using frmMain As New MainWindow
+                Dim doc As docSMWBMMain = GuiTests.GetDocument(frmMain)
+                Dim objIM As SMWBM_IM_InputParams = SetUpProjectWithResults(doc, strDir)
+                CType(Member(frmMain, "MenuOutputCreateOutput"), MenuItem).PerformClick()
+
+                Dim frmGraph As frmTimeSeriesGraph = GraphWindow(doc)
+                Dim objNatural As FastLine = CType(Member(frmGraph, "TSFastLineSimulated"), FastLine)
+                Dim objIrrigated As FastLine = CType(Member(frmGraph, "TSFastLineSimulatedZenvirix"), FastLine)
+                Dim objIrrigation As Series = CType(Member(frmGraph, "TSVolumeDailyIrrigation"), Series)
+                ' Date, ..., irrigation (3), ..., SMC irrigated (5), ..., GW flow (14), att. runoff (15), SMC natural (16).
+                Dim arrRows()() As String = File.ReadAllLines(Path.Combine(strDir, "p1_Zenvirix_Out.csv")).Skip(1).Select(Function(s) s.Split(","c)).ToArray()
+                Dim fnValue As Func(Of Integer, Integer, Double) = Function(i, nCol) Single.Parse(arrRows(i)(nCol), CultureInfo.InvariantCulture)
+                Assert.Equal(arrRows.Length, objNatural.YValues.Count)
+                Assert.Equal(arrRows.Length, objIrrigated.YValues.Count)
+                Assert.Equal(arrRows.Length, objIrrigation.YValues.Count)
+                For i As Integer = 0 To arrRows.Length - 1
+                    Assert.Equal(Date.ParseExact(arrRows(i)(0), "dd/MM/yyyy", CultureInfo.InvariantCulture).ToOADate(), objNatural.XValues(i))
+                    Assert.Equal(fnValue(i, 16), objNatural.YValues(i), 4)
+                    Assert.Equal(fnValue(i, 5), objIrrigated.YValues(i), 4)
+                    Assert.Equal(fnValue(i, 3), objIrrigation.YValues(i), 4)
+                Next
+                ' The deficit and wilting-point levels, in mm above the soil's capacity less PAW, span the run.
+                Dim sngBase As Single = CSng(CType(Member(doc.frmInput, "txtboxST2"), TextBox).Text) - CSng(objIM.PAW)
+                For Each objLevel In {New With {.strSeries = "TSFastLineAllowableDeficit", .strPercent = objIM.AD},
+                                      New With {.strSeries = "TSFastLineCriticalDeficit", .strPercent = objIM.CD},
+                                      New With {.strSeries = "TSFastLineWiltingPoint", .strPercent = objIM.WP}}
+                    Dim objLine As Series = CType(Member(frmGraph, objLevel.strSeries), Series)
+                    Assert.Equal({objNatural.XValues(0), objNatural.XValues(arrRows.Length - 1)}, {objLine.XValues(0), objLine.XValues(1)})
+                    Dim dblLevel As Double = sngBase + CSng(objLevel.strPercent) / 100 * CSng(objIM.PAW)
+                    Assert.Equal({dblLevel, dblLevel}, {objLine.YValues(0), objLine.YValues(1)})
+                Next
+                ' The period's flow statistics: the daily flow is GW flow plus attenuated runoff, from the first whole day.
+                Dim arrFlow = Enumerable.Range(1, arrRows.Length - 1).Select(Function(i) CSng(fnValue(i, 14) + fnValue(i, 15))).ToList()
+                Assert.Equal(arrFlow.Max(), doc.resultsSimulatedFlow.Stats.sngMaxFlow, 4)
+                Assert.Equal(arrFlow.Min(), doc.resultsSimulatedFlow.Stats.sngMinFlow, 4)
+                ' The graph draws both soil-moisture lines.
+                Dim objChart As TChart = CType(Member(frmGraph, "TChartTS"), TChart)
+                Assert.True(Pixels(objChart, objNatural.LinePen.Color) > 200)
+                Assert.True(Pixels(objChart, objIrrigated.LinePen.Color) > 200)
+
+                ' The run window's Reset Output empties the graph.
+                ' (A button of a window that is not shown takes no PerformClick; its Click is raised.)
+                Raise(Member(doc.frmRun, "btnResetOutput"), "OnClick", EventArgs.Empty)
+                Assert.Equal(0, objNatural.YValues.Count + objIrrigated.YValues.Count + objIrrigation.YValues.Count)
+                Assert.Equal(0, Pixels(objChart, objNatural.LinePen.Color))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CreateOutputWithoutAResultsFileGivesItsMessage()
+        Dim strDir As String = ModelTests.DataFolder()
+        Using objAnswers As New ModalAnswers
+            Using frmMain As New MainWindow
+                Dim doc As docSMWBMMain = GuiTests.GetDocument(frmMain)
+                doc.strProjFileName = Path.Combine(strDir, "none.wbmi")
+                objAnswers.Messages.Clear()
+                Raise(Member(doc.frmRun, "btnCreateOutput"), "OnClick", EventArgs.Empty)
+                Assert.Equal({"No raw output file could be found. Re-run the SMWBM model before attempting to re-create the output results."}, objAnswers.Messages)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CreateOutputFromAResultsFileWithoutDataGivesItsMessageAndLeavesTheGraphEmpty()
+        Dim strDir As String = ModelTests.DataFolder()
+        Using objAnswers As New ModalAnswers
+            Using frmMain As New MainWindow
+                Dim doc As docSMWBMMain = GuiTests.GetDocument(frmMain)
+                SetUpProjectWithResults(doc, strDir)
+                Dim strResults As String = Path.Combine(strDir, "p1_Zenvirix_Out.csv")
+                File.WriteAllLines(strResults, File.ReadAllLines(strResults).Take(1))
+                objAnswers.Messages.Clear()
+                CType(Member(frmMain, "MenuOutputCreateOutput"), MenuItem).PerformClick()
+                ' One message, and no statistics or graph from a read that failed.
+                Assert.Single(objAnswers.Messages)
+                Assert.Equal(0, CType(Member(GraphWindow(doc), "TSFastLineSimulated"), Series).YValues.Count)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WindowMenuCascadesTheWindowsAndRestoresTheirDefaultPlaces()
         Using objAnswers As New ModalAnswers
             Using frmMain As New MainWindow
@@ -147,6 +232,19 @@ Public Class GuiOutputTests
                     Assert.True(mnuView.Checked)
                     Assert.Equal(nHeight, ctlClient.Height)
                 Next
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ToolbarOpenButtonResetsTheOutputEvenWhenTheDialogIsCancelled()
+        Dim strDir As String = ModelTests.DataFolder()
+        Using objAnswers As New ModalAnswers
+            Using frmMain As MainWindow = MainWindowWithResults(strDir)
+                Dim objNatural As Series = CType(Member(GraphWindow(GuiTests.GetDocument(frmMain)), "TSFastLineSimulated"), Series)
+                Assert.NotEqual(0, objNatural.YValues.Count)
+                Raise(Member(frmMain, "toolbarNormal"), "OnButtonClick", New ToolBarButtonClickEventArgs(CType(Member(frmMain, "OpenButton"), ToolBarButton)))
+                Assert.Equal(0, objNatural.YValues.Count)
             End Using
         End Using
     End Sub

@@ -184,7 +184,8 @@ Public Class SMWBMResults
 
         arrData = strData.Split(",")
 
-        dateStart = arrData(0)
+        ' The model writes its dates as dd/MM/yyyy, whatever the culture reading them.
+        dateStart = Date.ParseExact(arrData(0), "dd/MM/yyyy", Nothing)
 
         ' Rain and storages are not read in this layout, so WB.sngTotRain stays at -1.
         If arrData.GetLength(0) = 4 Then
@@ -263,7 +264,7 @@ Public Class SMWBMResults
             sngDT = nrmUtils.TrimAndRemoveQuotes(arrData(nNewSoilMoist))
 
             arrTimeSeriesData.Add(sngTotalFlowInCMStep + sngFlowInCMStep)
-            arrTimeSeriesDates.Add(CDate(arrData(nDate)))
+            arrTimeSeriesDates.Add(Date.ParseExact(arrData(nDate), "dd/MM/yyyy", Nothing))
             arrTimeSeriesDT.Add(1)
 
             ' With irrigation, arrTimeSeriesSMC takes the nNewIrrigationStorage column and
@@ -302,7 +303,7 @@ Public Class SMWBMResults
 
                 arrTimeSeriesData.Add(sngTotalFlowInCMStep + sngFlowInCMStep)
 
-                arrTimeSeriesDates.Add(CDate(arrData(nDate)))
+                arrTimeSeriesDates.Add(Date.ParseExact(arrData(nDate), "dd/MM/yyyy", Nothing))
 
                 arrTimeSeriesDT.Add(1)
 
@@ -323,7 +324,7 @@ Public Class SMWBMResults
 
             End While
             ' arrData still holds the last data row, because the ending line is never split.
-            dateEnd = CDate(arrData(0))
+            dateEnd = Date.ParseExact(arrData(0), "dd/MM/yyyy", Nothing)
 
             'Note that as pond storage is irrelavent anyway, and has a negligable affect on the GW regime, in the case of
             'a non-pond plantation disregard pond storage.
