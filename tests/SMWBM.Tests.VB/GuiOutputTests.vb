@@ -174,6 +174,74 @@ Public Class GuiOutputTests
     End Sub
 
     <Fact>
+    Public Sub OutputOptionsAreKeptInTheRegistryAndReadBackAtTheNextStart()
+        Dim strDir As String = ModelTests.DataFolder()
+        Dim objKept As docSMWBMOutput.clsOutputOptions
+        Dim colNatural As Color
+        Using objAnswers As New ModalAnswers
+            Using frmMain As MainWindow = MainWindowWithResults(strDir)
+                Dim doc As docSMWBMMain = GuiTests.GetDocument(frmMain)
+                Dim frmGraph As frmTimeSeriesGraph = GraphWindow(doc)
+                objKept = doc.docOutput.OutputOptions
+
+                ' Output > Set Units, choosing the next unit.
+                Dim nUnits As Integer = (CInt(objKept.Units) + 1) Mod 5
+                objAnswers.DialogActions.Enqueue(Sub(frm)
+                                                     CType(Member(frm, "cmboUnits"), ComboBox).SelectedIndex = nUnits
+                                                     CType(Member(frm, "btnOK"), Button).PerformClick()
+                                                 End Sub)
+                CType(Member(frmMain, "MenuOutputSetUnits"), MenuItem).PerformClick()
+                Assert.Equal(nUnits, CInt(objKept.Units))
+                Assert.Equal(objKept.UnitsText.strUnits(nUnits), doc.docOutput.GetUnitsString())
+                ' The simulated factor turns ML/day over the model's area (10) into the chosen unit.
+                Dim arrPerMLPerDay() As Double = {1000000.0 / 86400, 1000000.0, 1000.0 / 86400, 1000.0, 1.0}
+                Assert.Equal(arrPerMLPerDay(nUnits) * doc.GetModelArea(), doc.docOutput.GetSimUnitConversionFactor(), 6)
+
+                ' Plot Data from the graph's menu opens on the traces chosen; Surface Runoff is turned over.
+                Dim bRunoff As Boolean = objKept.Traces.bSurfaceRunoff, bShown As Boolean = Not bRunoff
+                objAnswers.DialogActions.Enqueue(Sub(frm)
+                                                     Dim chkRunoff As CheckBox = CType(Member(frm, "chkSurfaceRunoff"), CheckBox)
+                                                     bShown = chkRunoff.Checked
+                                                     chkRunoff.Checked = Not bShown
+                                                     CType(Member(frm, "btnOK"), Button).PerformClick()
+                                                 End Sub)
+                CType(Member(frmGraph, "MenuOutputPlotData"), MenuItem).PerformClick()
+                Assert.Equal(bRunoff, bShown)
+                Assert.Equal(Not bRunoff, objKept.Traces.bSurfaceRunoff)
+
+                ' Output > Overlap Data Only: the menu shows the option as it opens, and a click turns it over.
+                Dim bOverlap As Boolean = objKept.sDataPeriod.bOverlapDataOnly
+                Dim mnuOverlap As MenuItem = CType(Member(frmMain, "MenuOutputOverlapDataOnly"), MenuItem)
+                Raise(Member(frmMain, "MenuOutput"), "OnPopup", EventArgs.Empty)
+                Assert.Equal(bOverlap, mnuOverlap.Checked)
+                mnuOverlap.PerformClick()
+                Assert.Equal(Not bOverlap, objKept.sDataPeriod.bOverlapDataOnly)
+                Assert.Equal(Not bOverlap, mnuOverlap.Checked)
+
+                ' Switch Trace Colours from the graph's menu swaps the soil-moisture line's colour.
+                Dim bSwitch As Boolean = objKept.bSwitchTraceColours
+                Dim objNatural As FastLine = CType(Member(frmGraph, "TSFastLineSimulated"), FastLine)
+                Dim colBefore As Color = objNatural.LinePen.Color
+                Raise(Member(frmGraph, "ContextMenu1"), "OnPopup", EventArgs.Empty)
+                CType(Member(frmGraph, "MenuSwitchTraceColours"), MenuItem).PerformClick()
+                Assert.Equal(Not bSwitch, objKept.bSwitchTraceColours)
+                Assert.NotEqual(colBefore, objNatural.LinePen.Color)
+                colNatural = objNatural.LinePen.Color
+            End Using
+
+            Using frmMain As New MainWindow
+                Dim objRead As docSMWBMOutput.clsOutputOptions = GuiTests.GetDocument(frmMain).docOutput.OutputOptions
+                Assert.Equal(objKept.Units, objRead.Units)
+                Assert.Equal(objKept.strFlowUnits, objRead.strFlowUnits)
+                Assert.Equal(objKept.Traces, objRead.Traces)
+                Assert.Equal(objKept.sDataPeriod.bOverlapDataOnly, objRead.sDataPeriod.bOverlapDataOnly)
+                Assert.Equal(objKept.bSwitchTraceColours, objRead.bSwitchTraceColours)
+                Assert.Equal(colNatural, CType(Member(GraphWindow(GuiTests.GetDocument(frmMain)), "TSFastLineSimulated"), FastLine).LinePen.Color)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WindowMenuCascadesTheWindowsAndRestoresTheirDefaultPlaces()
         Using objAnswers As New ModalAnswers
             Using frmMain As New MainWindow

@@ -262,7 +262,7 @@ Namespace NorleNor
                 OutputOptions.Traces.bSoilEvap = dlgPlot.chkSoilEvap.Checked
                 OutputOptions.Traces.bSoilMoisture = dlgPlot.chkSoilMoisture.Checked
                 OutputOptions.Traces.bSurfacePondage = dlgPlot.chkSurfacePondage.Checked
-                OutputOptions.Traces.bRainfall = dlgPlot.chkRainfall.Checked
+                OutputOptions.Traces.bSurfaceRunoff = dlgPlot.chkSurfaceRunoff.Checked
 
                 ' Settings are saved before the traces are refreshed.
                 SaveOptionsRegistry()
@@ -366,6 +366,7 @@ Namespace NorleNor
             Else
                 OutputOptions.bSwitchTraceColours = False
             End If
+            SaveOptionsRegistry()
             SetSwitchTraceColours()
             RedrawForms()
         End Sub
@@ -403,6 +404,7 @@ Namespace NorleNor
             Else
                 OutputOptions.sDataPeriod.bOverlapDataOnly = False
             End If
+            SaveOptionsRegistry()
             docMain.RefreshStatsAndFlowDurationOutputs()
         End Sub
 

@@ -31,7 +31,7 @@ Public Class frmPlotData
         chkSoilEvap.Checked = Options.Traces.bSoilEvap
         chkSoilMoisture.Checked = Options.Traces.bSoilMoisture
         chkSurfacePondage.Checked = Options.Traces.bSurfacePondage
-        chkRainfall.Checked = Options.Traces.bRainfall
+        chkSurfaceRunoff.Checked = Options.Traces.bSurfaceRunoff
     End Sub
 
 #End Region
