@@ -242,6 +242,93 @@ Public Class GuiOutputTests
     End Sub
 
     <Fact>
+    Public Sub MouseWheelZoomsTheGraphTowardThePointerAndTheContextMenuThatFollowsAScrollShowsNothing()
+        Dim strDir As String = ModelTests.DataFolder()
+        Using objAnswers As New ModalAnswers
+            Using frmMain As MainWindow = MainWindowWithResults(strDir)
+                Dim frmGraph As frmTimeSeriesGraph = GraphWindow(GuiTests.GetDocument(frmMain))
+                Dim objChart As TChart = CType(Member(frmGraph, "TChartTS"), TChart)
+                Pixels(objChart, Color.Empty) ' drawn once, so the axes have their places
+                Dim objBottom As Axis = objChart.Axes.Bottom
+                Dim dblMin As Double = objBottom.Minimum, dblMax As Double = objBottom.Maximum
+
+                ' One notch forward, three quarters along the time axis.
+                Dim nX As Integer = objBottom.IStartPos + objBottom.IAxisSize * 3 \ 4
+                Raise(objChart, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, nX, objChart.Height \ 2, 120))
+                Assert.True(objBottom.Maximum - objBottom.Minimum < dblMax - dblMin)
+                Assert.True((objBottom.Minimum + objBottom.Maximum) / 2 > (dblMin + dblMax) / 2)
+
+                ' The zoom scrolled the axes, so the next context menu shows no items; the one after shows them all.
+                Dim mnuContext As ContextMenu = CType(Member(frmGraph, "ContextMenu1"), ContextMenu)
+                Raise(mnuContext, "OnPopup", EventArgs.Empty)
+                Assert.DoesNotContain(mnuContext.MenuItems.Cast(Of MenuItem)(), Function(m) m.Visible)
+                Raise(mnuContext, "OnPopup", EventArgs.Empty)
+                Assert.All(mnuContext.MenuItems.Cast(Of MenuItem)(), Sub(m) Assert.True(m.Visible))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ZoomingOutLeavesNoValueAxisBelowZeroOnceTheGraphIsDrawn()
+        Dim strDir As String = ModelTests.DataFolder()
+        Using objAnswers As New ModalAnswers
+            Using frmMain As MainWindow = MainWindowWithResults(strDir)
+                Dim objChart As TChart = CType(Member(GraphWindow(GuiTests.GetDocument(frmMain)), "TChartTS"), TChart)
+                Pixels(objChart, Color.Empty) ' drawn once, so the axes have their places
+                Dim objLeft As Axis = objChart.Axes.Left
+                Raise(objChart, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, objChart.Width \ 2, objLeft.IStartPos + objLeft.IAxisSize \ 2, -240))
+                Assert.True(objLeft.Minimum < 0 And objChart.Axes.Right.Minimum < 0)
+                Pixels(objChart, Color.Empty)
+                Assert.Equal(0.0, objLeft.Minimum)
+                Assert.Equal(0.0, objChart.Axes.Right.Minimum)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ResizingTheGraphWindowResizesItsChartAlike()
+        Using objAnswers As New ModalAnswers
+            Using frmMain As New MainWindow
+                Dim frmGraph As frmTimeSeriesGraph = GraphWindow(GuiTests.GetDocument(frmMain))
+                Dim objChart As TChart = CType(Member(frmGraph, "TChartTS"), TChart)
+                Dim szChart As Size = objChart.Size
+                frmGraph.Size += New Size(100, 50)
+                Assert.Equal(szChart + New Size(100, 50), objChart.Size)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GraphMenuCopiesTheGraphToTheClipboardAndPreviewsItsPrintout()
+        Dim strDir As String = ModelTests.DataFolder()
+        Using objAnswers As New ModalAnswers
+            Using frmMain As MainWindow = MainWindowWithResults(strDir)
+                Dim frmGraph As frmTimeSeriesGraph = GraphWindow(GuiTests.GetDocument(frmMain))
+                Clipboard.Clear()
+                CType(Member(frmGraph, "MenuEditCopy"), MenuItem).PerformClick()
+                Assert.True(Clipboard.ContainsImage())
+
+                Dim dlgPreview As PrintPreviewDialog = Nothing
+                objAnswers.DialogActions.Enqueue(Sub(frm)
+                                                     dlgPreview = TryCast(frm, PrintPreviewDialog)
+                                                     frm.Close()
+                                                 End Sub)
+                CType(Member(frmGraph, "MenuFilePrintPreview"), MenuItem).PerformClick()
+                Assert.NotNull(dlgPreview)
+                Assert.NotNull(dlgPreview.Document)
+
+                ' The main window's Print, Preview and Copy wait for a graph window to be active.
+                frmMain.UpdateEnableTeeChartButtons()
+                For Each strItem As String In {"MenuItemPrint", "MenuItemPreview", "MenuEditCopy"}
+                    Assert.False(CType(Member(frmMain, strItem), MenuItem).Enabled)
+                Next
+                Assert.False(CType(Member(frmMain, "PrintButton"), ToolBarButton).Enabled)
+                Assert.False(CType(Member(frmMain, "PreviewButton"), ToolBarButton).Enabled)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WindowMenuCascadesTheWindowsAndRestoresTheirDefaultPlaces()
         Using objAnswers As New ModalAnswers
             Using frmMain As New MainWindow
