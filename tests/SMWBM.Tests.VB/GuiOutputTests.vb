@@ -426,4 +426,39 @@ Public Class GuiOutputTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ExitAsksOnceToSaveTheChangedProjectAndEndsTheProgram()
+        Dim strDir As String = ModelTests.DataFolder()
+        Using objAnswers As New ModalAnswers
+            Using frmMain As New MainWindow
+                Dim doc As docSMWBMMain = GuiTests.GetDocument(frmMain)
+                SetUpProjectWithResults(doc, strDir)
+                File.WriteAllText(doc.strProjFileName, "")
+                objAnswers.Messages.Clear()
+                objAnswers.MessageAnswers.Enqueue(DialogResult.Yes)
+                CType(Member(frmMain, "MenuFileExit"), MenuItem).PerformClick()
+                ' Application.Exit closes the main window, whose Closing comes back to the exit.
+                frmMain.GetType().GetMethod("ClosingMainAppHander", Flags).Invoke(frmMain, {frmMain, New System.ComponentModel.CancelEventArgs()})
+
+                Assert.Equal({"Project setting has been changed. Do you want to save the project file?"}, objAnswers.Messages)
+                Dim arrSaved() As String = File.ReadAllLines(doc.strProjFileName)
+                Assert.Equal(Path.Combine(strDir, "rain.csv"), arrSaved(Array.IndexOf(arrSaved, "RainFile") + 1))
+                Assert.Equal("100", arrSaved(Array.IndexOf(arrSaved, "PlantAvailableWater") + 1))
+
+                ' The program's message loop ends: the quit the exit posted ends a loop at once.
+                Dim bTimedOut As Boolean = False
+                Dim objLoop As New ApplicationContext
+                Using tmrGuard As New Timer With {.Interval = 10000}
+                    AddHandler tmrGuard.Tick, Sub()
+                                                  bTimedOut = True
+                                                  objLoop.ExitThread()
+                                              End Sub
+                    tmrGuard.Start()
+                    Application.Run(objLoop)
+                End Using
+                Assert.False(bTimedOut)
+            End Using
+        End Using
+    End Sub
+
 End Class
