@@ -184,8 +184,7 @@ Public Class SMWBMResults
 
         arrData = strData.Split(",")
 
-        ' The model writes its dates as dd/MM/yyyy, whatever the culture reading them.
-        dateStart = Date.ParseExact(arrData(0), "dd/MM/yyyy", Nothing)
+        dateStart = arrData(0)
 
         ' Rain and storages are not read in this layout, so WB.sngTotRain stays at -1.
         If arrData.GetLength(0) = 4 Then
@@ -264,7 +263,7 @@ Public Class SMWBMResults
             sngDT = nrmUtils.TrimAndRemoveQuotes(arrData(nNewSoilMoist))
 
             arrTimeSeriesData.Add(sngTotalFlowInCMStep + sngFlowInCMStep)
-            arrTimeSeriesDates.Add(Date.ParseExact(arrData(nDate), "dd/MM/yyyy", Nothing))
+            arrTimeSeriesDates.Add(CDate(arrData(nDate)))
             arrTimeSeriesDT.Add(1)
 
             ' With irrigation, arrTimeSeriesSMC takes the nNewIrrigationStorage column and
@@ -303,7 +302,7 @@ Public Class SMWBMResults
 
                 arrTimeSeriesData.Add(sngTotalFlowInCMStep + sngFlowInCMStep)
 
-                arrTimeSeriesDates.Add(Date.ParseExact(arrData(nDate), "dd/MM/yyyy", Nothing))
+                arrTimeSeriesDates.Add(CDate(arrData(nDate)))
 
                 arrTimeSeriesDT.Add(1)
 
@@ -324,7 +323,7 @@ Public Class SMWBMResults
 
             End While
             ' arrData still holds the last data row, because the ending line is never split.
-            dateEnd = Date.ParseExact(arrData(0), "dd/MM/yyyy", Nothing)
+            dateEnd = CDate(arrData(0))
 
             'Note that as pond storage is irrelavent anyway, and has a negligable affect on the GW regime, in the case of
             'a non-pond plantation disregard pond storage.
