@@ -60,22 +60,8 @@ Public Class GuiOutputTests
         CType(Member(doc.frmInput, "txtboxEvapFile"), TextBox).Text = Path.Combine(strDir, "evap.csv")
         doc.strProjFileName = Path.Combine(strDir, "p1.wbmi")
 
-        Dim objModel As New SMWBM_IM.clsSMWBM_IM
-        objModel.RainFileName = Path.Combine(strDir, "rain.csv")
-        objModel.EvapFileName = Path.Combine(strDir, "evap.csv")
-        objModel.ProjectFileName = doc.strProjFileName
-        objModel.StartDateTime = New Date(2000, 1, 1)
-        objModel.EndDateTime = New Date(2004, 12, 31)
-        Dim arrSoil() As Single = {objIn.AreaUnits, objIn.POW, objIn.SL, objIn.ST, objIn.FT, objIn.AI, objIn.Zmin, objIn.Zmax, objIn.PI,
-            objIn.R, objIn.DIV, objIn.TL, objIn.GL, objIn.LAG, objIn.QOBS * 0.001! / objIn.AreaUnits, objIn.AA, objIn.BB}
-        ' PAW, AD, CD, PAR, AppD, RT, Oct to Mar, Kc, WP, EFF, fixed Kc.
-        Dim arrIM() As Single = {100, 60, 50, 20, 4, 5, 9, 2, 1, 20, 0.8, 0}
-        For i As Integer = 0 To 16
-            objModel.Parameters(i) = arrSoil(i)
-        Next
-        For i As Integer = 0 To arrIM.Length - 1
-            objModel.IM_Parameters(i) = arrIM(i)
-        Next
+        ' The same soil and irrigation values as the window's, run by the irrigation model.
+        Dim objModel As SMWBM_IM.clsSMWBM_IM = ModelTests.NewIrrigationModel(strDir, New Date(2004, 12, 31))
         Assert.True(objModel.Process(Nothing, Function(a, b) True, Function(s) True, Function(s) True, False, -1, False))
         Return objIM
     End Function

@@ -35,9 +35,9 @@ Public Class ModelTests
     End Function
 
     ' Soil parameters in the order of the models' parameter indexes 0 to 16.
-    Private ReadOnly arrSoil() As Single = {10, 2, 20, 150, 2, 0.5, 10, 200, 1.5, 0.5, 0.5, 1, 5, 0, 0.2, 0.1, 0.2}
+    Private Shared ReadOnly arrSoil() As Single = {10, 2, 20, 150, 2, 0.5, 10, 200, 1.5, 0.5, 0.5, 1, 5, 0, 0.2, 0.1, 0.2}
 
-    Private Function NewIrrigationModel(ByVal strDir As String, ByVal dttmEnd As Date) As SMWBM_IM.clsSMWBM_IM
+    Friend Shared Function NewIrrigationModel(ByVal strDir As String, ByVal dttmEnd As Date) As SMWBM_IM.clsSMWBM_IM
         Dim objModel As New SMWBM_IM.clsSMWBM_IM
         objModel.RainFileName = Path.Combine(strDir, "rain.csv")
         objModel.EvapFileName = Path.Combine(strDir, "evap.csv")
