@@ -119,8 +119,7 @@ Public Class GuiOutputTests
                 Assert.True(Pixels(objChart, objIrrigated.LinePen.Color) > 200)
 
                 ' The run window's Reset Output empties the graph.
-                ' (A button of a window that is not shown takes no PerformClick; its Click is raised.)
-                Raise(Member(doc.frmRun, "btnResetOutput"), "OnClick", EventArgs.Empty)
+                ModalAnswers.Click(doc.frmRun.btnResetOutput)
                 Assert.Equal(0, objNatural.YValues.Count + objIrrigated.YValues.Count + objIrrigation.YValues.Count)
                 Assert.Equal(0, Pixels(objChart, objNatural.LinePen.Color))
             End Using
@@ -135,7 +134,7 @@ Public Class GuiOutputTests
                 Dim doc As docSMWBMMain = GuiTests.GetDocument(frmMain)
                 doc.strProjFileName = Path.Combine(strDir, "none.wbmi")
                 objAnswers.Messages.Clear()
-                Raise(Member(doc.frmRun, "btnCreateOutput"), "OnClick", EventArgs.Empty)
+                ModalAnswers.Click(doc.frmRun.btnCreateOutput)
                 Assert.Equal({"No raw output file could be found. Re-run the SMWBM model before attempting to re-create the output results."}, objAnswers.Messages)
             End Using
         End Using
