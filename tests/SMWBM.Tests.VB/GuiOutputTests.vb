@@ -33,6 +33,11 @@ Public Class GuiOutputTests
         Return CType(doc.docOutput.GetForm(docSMWBMMain.FormType.TimeSeries), frmTimeSeriesGraph)
     End Function
 
+    ''' <summary>An item of the menu that a right-click on the graph's chart opens.</summary>
+    Private Shared Function ChartMenuItem(ByVal frmGraph As frmTimeSeriesGraph, ByVal strText As String) As MenuItem
+        Return CType(Member(frmGraph, "TChartTS"), TChart).ContextMenu.MenuItems.Cast(Of MenuItem)().Single(Function(m) m.Text = strText)
+    End Function
+
     ''' <summary>How many pixels of the given colour the chart paints.</summary>
     Private Shared Function Pixels(ByVal objChart As TChart, ByVal colLine As Color) As Integer
         Using bmp As New Bitmap(objChart.Width, objChart.Height)
@@ -190,7 +195,7 @@ Public Class GuiOutputTests
                                                      chkRunoff.Checked = Not bShown
                                                      CType(Member(frm, "btnOK"), Button).PerformClick()
                                                  End Sub)
-                CType(Member(frmGraph, "MenuOutputPlotData"), MenuItem).PerformClick()
+                ChartMenuItem(frmGraph, "&Plot Data").PerformClick()
                 Assert.Equal(bRunoff, bShown)
                 Assert.Equal(Not bRunoff, objKept.Traces.bSurfaceRunoff)
 
@@ -207,8 +212,8 @@ Public Class GuiOutputTests
                 Dim bSwitch As Boolean = objKept.bSwitchTraceColours
                 Dim objNatural As FastLine = CType(Member(frmGraph, "TSFastLineSimulated"), FastLine)
                 Dim colBefore As Color = objNatural.LinePen.Color
-                Raise(Member(frmGraph, "ContextMenu1"), "OnPopup", EventArgs.Empty)
-                CType(Member(frmGraph, "MenuSwitchTraceColours"), MenuItem).PerformClick()
+                Raise(CType(Member(frmGraph, "TChartTS"), TChart).ContextMenu, "OnPopup", EventArgs.Empty)
+                ChartMenuItem(frmGraph, "Switch Trace Colours").PerformClick()
                 Assert.Equal(Not bSwitch, objKept.bSwitchTraceColours)
                 Assert.NotEqual(colBefore, objNatural.LinePen.Color)
                 colNatural = objNatural.LinePen.Color
@@ -244,7 +249,7 @@ Public Class GuiOutputTests
                 Assert.True((objBottom.Minimum + objBottom.Maximum) / 2 > (dblMin + dblMax) / 2)
 
                 ' The zoom scrolled the axes, so the next context menu shows no items; the one after shows them all.
-                Dim mnuContext As ContextMenu = CType(Member(frmGraph, "ContextMenu1"), ContextMenu)
+                Dim mnuContext As ContextMenu = objChart.ContextMenu
                 Raise(mnuContext, "OnPopup", EventArgs.Empty)
                 Assert.DoesNotContain(mnuContext.MenuItems.Cast(Of MenuItem)(), Function(m) m.Visible)
                 Raise(mnuContext, "OnPopup", EventArgs.Empty)

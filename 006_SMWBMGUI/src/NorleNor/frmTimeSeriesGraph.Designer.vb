@@ -112,6 +112,7 @@ Partial Class frmTimeSeriesGraph
         Me.TChartTS.Axes.Top.Ticks.Length = 1
         Me.TChartTS.Axes.Top.Visible = False
         Me.TChartTS.BackColor = System.Drawing.Color.White
+        Me.TChartTS.ContextMenu = Me.ContextMenu1
         Me.TChartTS.Cursor = System.Windows.Forms.Cursors.Default
         Me.TChartTS.Header.Lines = New String() {"Flow-Duration Curve"}
         Me.TChartTS.Header.Visible = False
