@@ -33,9 +33,14 @@ Public Class GuiOutputTests
         Return CType(doc.docOutput.GetForm(docSMWBMMain.FormType.TimeSeries), frmTimeSeriesGraph)
     End Function
 
+    ''' <summary>The chart that fills the graph window.</summary>
+    Private Shared Function GraphChart(ByVal frmGraph As frmTimeSeriesGraph) As TChart
+        Return CType(Member(frmGraph, "TChartTS"), TChart)
+    End Function
+
     ''' <summary>An item of the menu that a right-click on the graph's chart opens.</summary>
     Private Shared Function ChartMenuItem(ByVal frmGraph As frmTimeSeriesGraph, ByVal strText As String) As MenuItem
-        Return CType(Member(frmGraph, "TChartTS"), TChart).ContextMenu.MenuItems.Cast(Of MenuItem)().Single(Function(m) m.Text = strText)
+        Return GraphChart(frmGraph).ContextMenu.MenuItems.Cast(Of MenuItem)().Single(Function(m) m.Text = strText)
     End Function
 
     ''' <summary>How many pixels of the given colour the chart paints.</summary>
@@ -119,7 +124,7 @@ Public Class GuiOutputTests
                 Assert.Equal(arrFlow.Max(), doc.resultsSimulatedFlow.Stats.sngMaxFlow, 4)
                 Assert.Equal(arrFlow.Min(), doc.resultsSimulatedFlow.Stats.sngMinFlow, 4)
                 ' The graph draws both soil-moisture lines.
-                Dim objChart As TChart = CType(Member(frmGraph, "TChartTS"), TChart)
+                Dim objChart As TChart = GraphChart(frmGraph)
                 Assert.True(Pixels(objChart, objNatural.LinePen.Color) > 200)
                 Assert.True(Pixels(objChart, objIrrigated.LinePen.Color) > 200)
 
@@ -212,7 +217,7 @@ Public Class GuiOutputTests
                 Dim bSwitch As Boolean = objKept.bSwitchTraceColours
                 Dim objNatural As FastLine = CType(Member(frmGraph, "TSFastLineSimulated"), FastLine)
                 Dim colBefore As Color = objNatural.LinePen.Color
-                Raise(CType(Member(frmGraph, "TChartTS"), TChart).ContextMenu, "OnPopup", EventArgs.Empty)
+                Raise(GraphChart(frmGraph).ContextMenu, "OnPopup", EventArgs.Empty)
                 ChartMenuItem(frmGraph, "Switch Trace Colours").PerformClick()
                 Assert.Equal(Not bSwitch, objKept.bSwitchTraceColours)
                 Assert.NotEqual(colBefore, objNatural.LinePen.Color)
@@ -237,7 +242,7 @@ Public Class GuiOutputTests
         Using objAnswers As New ModalAnswers
             Using frmMain As MainWindow = MainWindowWithResults(strDir)
                 Dim frmGraph As frmTimeSeriesGraph = GraphWindow(GuiTests.GetDocument(frmMain))
-                Dim objChart As TChart = CType(Member(frmGraph, "TChartTS"), TChart)
+                Dim objChart As TChart = GraphChart(frmGraph)
                 Pixels(objChart, Color.Empty) ' drawn once, so the axes have their places
                 Dim objBottom As Axis = objChart.Axes.Bottom
                 Dim dblMin As Double = objBottom.Minimum, dblMax As Double = objBottom.Maximum
@@ -263,7 +268,7 @@ Public Class GuiOutputTests
         Dim strDir As String = ModelTests.DataFolder()
         Using objAnswers As New ModalAnswers
             Using frmMain As MainWindow = MainWindowWithResults(strDir)
-                Dim objChart As TChart = CType(Member(GraphWindow(GuiTests.GetDocument(frmMain)), "TChartTS"), TChart)
+                Dim objChart As TChart = GraphChart(GraphWindow(GuiTests.GetDocument(frmMain)))
                 Pixels(objChart, Color.Empty) ' drawn once, so the axes have their places
                 Dim objLeft As Axis = objChart.Axes.Left
                 Raise(objChart, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, objChart.Width \ 2, objLeft.IStartPos + objLeft.IAxisSize \ 2, -240))
@@ -280,7 +285,7 @@ Public Class GuiOutputTests
         Using objAnswers As New ModalAnswers
             Using frmMain As New MainWindow
                 Dim frmGraph As frmTimeSeriesGraph = GraphWindow(GuiTests.GetDocument(frmMain))
-                Dim objChart As TChart = CType(Member(frmGraph, "TChartTS"), TChart)
+                Dim objChart As TChart = GraphChart(frmGraph)
                 Dim szChart As Size = objChart.Size
                 frmGraph.Size += New Size(100, 50)
                 Assert.Equal(szChart + New Size(100, 50), objChart.Size)
