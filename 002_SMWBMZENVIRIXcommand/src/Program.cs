@@ -297,7 +297,8 @@ namespace SMWBM_ZENVIRIX.command
             for (int i = 0; i < 12; i++)
             {
                 float fltKc = 0f;
-                float.TryParse(cmdSWMWBM_IM_InputParams.KcMonthly[i], out fltKc);
+                if (!float.TryParse(cmdSWMWBM_IM_InputParams.KcMonthly[i], out fltKc) && cmdSWMWBM_IM_InputParams.KcType == "MONTHLY")
+                    throw new Exception("--Kc error, should be either Fix value or Monthly values");
                 theSMWBM_IM_Model.set_IM_Parameters(12 + i, fltKc);
             }
 
