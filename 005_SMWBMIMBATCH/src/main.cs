@@ -144,6 +144,11 @@ namespace SMWBM_IM_BATCH
                         idx_soil = j; break;
                     }
                 }
+                if (idx_soil == -1)
+                {
+                    System.Console.WriteLine("Error: Soil Name " + soil_name + " is not in " + strSoilFile);
+                    continue;
+                }
                 strArg = strArg + " --AreaUnits=\"" + EscapeArg(dtSoil.Rows[idx_soil]["Area"]) + "\"";
                 strArg = strArg + " --ST=\"" + EscapeArg(dtSoil.Rows[idx_soil]["ST"]) + "\"";
                 strArg = strArg + " --FT=\"" + EscapeArg(dtSoil.Rows[idx_soil]["FT"]) + "\"";
@@ -168,6 +173,11 @@ namespace SMWBM_IM_BATCH
                         idx_crop = j; break;
                     }
                 }
+                if (idx_crop == -1)
+                {
+                    System.Console.WriteLine("Error: Crop Type " + crop_type + " is not in " + strCropFile);
+                    continue;
+                }
                 strArg = strArg + " --PI=\"" + EscapeArg(dtCrop.Rows[idx_crop]["PI"]) + "\"";
                 strArg = strArg + " --Kc=\"" + EscapeArg(dtCrop.Rows[idx_crop]["Crop Coeff."]) + "\"";
                 strArg = strArg + " --Eff=\"" + EscapeArg(dtCrop.Rows[idx_crop]["Irrigation Efficiency"]) + "\"";
@@ -191,8 +201,11 @@ namespace SMWBM_IM_BATCH
                 p.StartInfo.UseShellExecute = false;           
 
                 p.Start();
+                var stdOutput = p.StandardOutput.ReadToEndAsync();
                 System.Console.WriteLine("Error Output: " + p.StandardError.ReadToEnd());
-                System.Console.WriteLine("Standard Output: " + p.StandardOutput.ReadToEnd());
+                System.Console.WriteLine("Standard Output: " + stdOutput.Result);
+                p.WaitForExit();
+                p.Close();
             }
 
 

@@ -25,6 +25,15 @@ namespace SMWBM.Tests
             Assert.Contains("--AreaUnits=\"5\" --ST=\"120\"", output);
             Assert.Contains("--Kc=\"1,1,1,1,1,0.5,0.5,0.5,0.5,1,1,1\"", output);
             Assert.Contains("Optimisation of PAR value was", output);
+
+            // A soil or crop that its list lacks is reported, and the rows after it still run.
+            File.WriteAllLines(Path.Combine(dir, "missing.csv"), new[] { File.ReadAllLines(Path.Combine(dir, "sim.csv"))[0],
+                "3,Clay,Pasture,rain.csv,evap.csv,1/1/2000,31/12/2000,0,0", "4,Loam,Rice,rain.csv,evap.csv,1/1/2000,31/12/2000,0,0",
+                "5,Loam,Pasture,rain.csv,evap.csv,1/1/2000,31/12/2000,0,0" });
+            output = Run.Program("SMWBMIMBATCH.exe", "--Sim=missing.csv --Soil=soil.csv --Crop=crop.csv", dir);
+            Assert.Contains("Error: Soil Name Clay is not in soil.csv", output);
+            Assert.Contains("Error: Crop Type Rice is not in crop.csv", output);
+            Assert.True(File.Exists(Path.Combine(dir, "SC_5_Soil_Loam_Crop_Pasture.wbmi")));
         }
     }
 }
