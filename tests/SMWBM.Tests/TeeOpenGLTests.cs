@@ -37,11 +37,16 @@ namespace SMWBM.Tests
         }
 
         [Fact]
-        public void DisposeClearsTeeBaseAndTheChartsFlag()
+        public void FontsRepaintAWebChartAndDisposeClearsTeeBaseAndTheChartsFlag()
         {
             var webChart = new WebChart();
             var openGL = new TeeOpenGL { WebChart = webChart, Active = true };
             Assert.Same(openGL, TeeBase.TeeOpenGL);
+
+            // The fonts repaint the attached chart, which is no TChart here.
+            openGL.FontOutlines = true;
+            openGL.FontExtrusion = 2;
+            Assert.True(((GraphicsGL)webChart.Chart.Graphics3D).FontOutlines);
 
             openGL.Dispose();
             Assert.Null(TeeBase.TeeOpenGL);
