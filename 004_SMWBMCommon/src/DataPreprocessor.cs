@@ -78,6 +78,8 @@ namespace SMWBM.Common
 
                 if (response.startPosition == -1)
                 {
+                    // No record on or after the start date: the data run out before the end date
+                    response.endDate = endDate;
                     return response;
                 }
 
@@ -246,6 +248,7 @@ namespace SMWBM.Common
             }
             catch (Exception)
             {
+                throw;
             }
 
             return response;
@@ -270,10 +273,11 @@ namespace SMWBM.Common
             min = 0;
             max = 0;
                            
-            using (var fStream = File.Open(filePath, FileMode.Open))
+            using (var fStream = File.OpenRead(filePath))
             {
                 max = fStream.Length;
             }
+            long fileLength = max;
 
             while (min < max-1)
             {
@@ -282,7 +286,7 @@ namespace SMWBM.Common
                 new_mid = mid;
                 while (true)
                 {
-                    using (var fStream = File.Open(filePath, FileMode.Open))
+                    using (var fStream = File.OpenRead(filePath))
                     {
                         
                         fStream.Seek(new_mid, SeekOrigin.Begin);
@@ -303,7 +307,7 @@ namespace SMWBM.Common
 
                 while (true)
                 {
-                    using (var fStream = File.Open(filePath, FileMode.Open))
+                    using (var fStream = File.OpenRead(filePath))
                     {
                         fStream.Seek(nxt_pos, SeekOrigin.Begin);
                         int ch = fStream.ReadByte();
@@ -351,6 +355,10 @@ namespace SMWBM.Common
                     min = nxt_pos;
                 }
             }
+
+            // Not found: return the first record after the key, if there is one
+            if (max < fileLength)
+                return max;
 
             // Return Not Found
             return -1;

@@ -61,6 +61,10 @@ namespace SMWBM.Tests
 
             Assert.False(Check(rain, rain, new DateTime(2000, 1, 1), new DateTime(2000, 1, 9), out info));
             Assert.Contains("Rainfall Ran out of Rainfall  data before the End Date of run!", info);
+
+            // A run that starts after the last record has no data at all.
+            Assert.False(Check(rain, rain, new DateTime(2000, 2, 1), new DateTime(2000, 2, 9), out info));
+            Assert.Contains("Rainfall Ran out of Rainfall  data before the End Date of run!", info);
         }
 
         [Fact]
@@ -71,6 +75,9 @@ namespace SMWBM.Tests
 
             Assert.Equal("2000-01-01,1\n".Length * 2, DataPreprocessor.BinarySearchIterative(path, new DateTime(2000, 1, 3)));
             Assert.Equal(-1, DataPreprocessor.BinarySearchIterative(path, new DateTime(2000, 2, 1)));
+            // A file that another program holds open for reading is searched too.
+            using (new FileStream(path, FileMode.Open, FileAccess.Read, FileShare.Read))
+                Assert.Equal(0, DataPreprocessor.BinarySearchIterative(path, new DateTime(2000, 1, 1)));
 
             var range = DataPreprocessor.checkTimeSeriesRange(new DateTime(2000, 1, 2), new DateTime(2000, 1, 4), path, p => { });
             Assert.Equal(3, range.rowCount);
@@ -80,6 +87,15 @@ namespace SMWBM.Tests
 
             string gap = Write(dir, "g.csv", "2000-01-01,1", "", "2000-01-02,0");
             Assert.Throws<InvalidDataException>(() => DataPreprocessor.checkTimeSeriesRange(new DateTime(2000, 1, 1), new DateTime(2000, 1, 2), gap, p => { }));
+
+            // A start date before the first record, or between two records, starts at the next record.
+            string weekly = Write(dir, "w.csv", "2000-01-01,1", "2000-01-08,0", "2000-01-15,2");
+            Assert.Equal(0, DataPreprocessor.BinarySearchIterative(weekly, new DateTime(1999, 12, 1)));
+            range = DataPreprocessor.checkTimeSeriesRange(new DateTime(2000, 1, 5), new DateTime(2000, 1, 15), weekly, p => { });
+            Assert.Equal("2000-01-01,1\n".Length, range.startPosition);
+            Assert.Equal(new DateTime(2000, 1, 8), range.firstDate);
+            Assert.True(range.firstDateMismatch);
+            Assert.Equal(2, range.rowCount);
         }
 
         [Fact]
@@ -92,6 +108,9 @@ namespace SMWBM.Tests
             Assert.Equal(TimeSpan.FromDays(3), intervals.maxInterval);
             Assert.Equal(new DateTime(2000, 1, 5), intervals.maxIntervalDate);
             Assert.Equal(9, max);
+
+            // A file that cannot be read is an error, not an empty analysis.
+            Assert.Throws<FileNotFoundException>(() => DataPreprocessor.analyseTimeSeriesIntervals(0, 4, path + ".missing", out max, p => { }));
         }
 
         [Fact]
