@@ -1142,7 +1142,7 @@ Public Class clsSMWBM
                     sngPE1 = 0.0
                 Case Is < PndStor
                     sngPE1 = EvPot
-                Case Is > PndStor
+                Case Is >= PndStor
                     sngPE1 = PndStor
             End Select
 
@@ -1384,7 +1384,7 @@ Public Class clsSMWBM
                     sngPE1 = 0.0
                 Case Is < PndStor
                     sngPE1 = EvPot
-                Case Is > PndStor
+                Case Is >= PndStor
                     sngPE1 = PndStor
             End Select
 
@@ -1552,7 +1552,7 @@ Public Class clsSMWBM
             'determine number of hours with rainfall
             nMaxHour = CShort(CDbl(AA) + CDbl(BB) * sngRain)
             ' The number of rain hours is AA + BB*rain rounded by CShort, then clamped to 1..24.
-            If nMaxHour = 0 Then
+            If nMaxHour < 1 Then
                 nMaxHour = 1
             ElseIf nMaxHour > 24 Then
                 nMaxHour = 24

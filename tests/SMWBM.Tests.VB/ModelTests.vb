@@ -85,6 +85,12 @@ Public Class ModelTests
             Assert.InRange(sngS1, 0.0!, 150.0!)
         Next
         Assert.Contains("SMWBM Run Complete.", lstTask)
+
+        ' A negative intercept AA still gives a day of light rain one rain hour.
+        objModel = NewNaturalModel(strDir, "neg.wbmi", New Date(2001, 1, 1), New Date(2001, 12, 31))
+        objModel(15) = -2
+        Assert.True(objModel.Process(Nothing, AddressOf UpdateProgressBar, AddressOf UpdateTaskBar, AddressOf UpdateProgressInfo, False, -1, False))
+        Assert.Equal(1 + 365, File.ReadAllLines(Path.Combine(strDir, "neg_Out.csv")).Length)
     End Sub
 
     <Fact>
