@@ -556,6 +556,10 @@ Public Class clsSMWBM_IM
 
         If bChecks = False Then
             UpdateTaskBar("File checks failed!")
+            sngPAR = -1
+            If IsNothing(swIrrOptFile) = False Then
+                swIrrOptFile.Close()
+            End If
             Return False
         End If
 
@@ -633,6 +637,7 @@ Public Class clsSMWBM_IM
         PAR = pOrg
         HAR = pOrgHar
         FileClose(RainFileInfo.nFileNo)
+        Return True
     End Function
 
     Public Sub CancelRun()
@@ -831,9 +836,9 @@ Public Class clsSMWBM_IM
                                 If (n < zenvirixScheduled) Then
                                     ' The hour's irrigation is capped at the room left below
                                     ' AD after that hour's rain, using S1 at the start of the
-                                    ' hour. For example, AD 120, S1 110 and rain 2 allow at
-                                    ' most 8 mm.
-                                    zenvirixPotentialLast = (AD - S1 - dr.arrsngRain(n))
+                                    ' hour, and never below zero. For example, AD 120, S1 110
+                                    ' and rain 2 allow at most 8 mm.
+                                    zenvirixPotentialLast = Max(0, AD - S1 - dr.arrsngRain(n))
                                     If zenvirixPotentialLast < irr.arrsngRain(n) Then
                                         irr.arrsngRain(n) = zenvirixPotentialLast
                                     End If
@@ -1548,7 +1553,7 @@ BeyondSTD1:
                     PndEv = 0
                 Case Is < PndStor
                     PndEv = EvPot
-                Case Is > PndStor
+                Case Is >= PndStor
                     PndEv = PndStor
             End Select
             EvPot -= PndEv
@@ -1727,7 +1732,7 @@ BeyondSTD1:
                     PndEv = 0
                 Case Is < PndStor
                     PndEv = EvPot
-                Case Is > PndStor
+                Case Is >= PndStor
                     PndEv = PndStor
             End Select
             EvPot -= PndEv
@@ -1831,7 +1836,7 @@ BeyondSTD1:
     Class ZenvirixStatCompareClass
         Implements IComparer
         Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
-            Return CType(x, ZenvirixStat).PAR < CType(y, ZenvirixStat).PAR
+            Return CType(x, ZenvirixStat).PAR.CompareTo(CType(y, ZenvirixStat).PAR)
         End Function
     End Class
 #End Region
@@ -1879,7 +1884,7 @@ BeyondSTD1:
         ' 24.
         intTemp = CShort(AA + BB * sngRain)
 
-        If intTemp = 0 Then
+        If intTemp < 1 Then
             intTemp = 1
         ElseIf intTemp > 24 Then
             intTemp = 24
@@ -2092,7 +2097,7 @@ CreateIrrOutputError:
                 If j >= ZenvirixStart Then
                     bCollectStart = True
                 End If
-                If ((ZenvirixStart < ZenvirixEnd And (j >= ZenvirixStart And j <= ZenvirixEnd)) Or (ZenvirixStart >= ZenvirixEnd And (j <= ZenvirixStart Or j >= ZenvirixEnd))) Then
+                If ((ZenvirixStart <= ZenvirixEnd And (j >= ZenvirixStart And j <= ZenvirixEnd)) Or (ZenvirixStart > ZenvirixEnd And (j >= ZenvirixStart Or j <= ZenvirixEnd))) Then
                     itemTotal += arrYearOutput(i)(j)
                 End If
                 ' A window total is added when month ZenvirixEnd is reached, provided ZenvirixStart

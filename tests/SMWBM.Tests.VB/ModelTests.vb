@@ -134,6 +134,16 @@ Public Class ModelTests
 
         Dim arrMonthly() As String = File.ReadAllLines(Path.Combine(strDir, "p1_IM_Monthly_Out.csv"))
         Assert.Equal(2 + 5, arrMonthly.Length)
+
+        ' With AD at CD, an hour whose rain already fills the soil to AD gets no irrigation, and none
+        ' is taken away.
+        objModel = NewIrrigationModel(strDir, New Date(2009, 12, 31))
+        objModel.ProjectFileName = Path.Combine(strDir, "full.wbmi")
+        objModel.IM_Parameters(1) = 50
+        Assert.True(objModel.Process(Nothing, AddressOf UpdateProgressBar, AddressOf UpdateTaskBar, AddressOf UpdateProgressInfo, False, -1, False))
+        For Each strLine As String In File.ReadAllLines(Path.Combine(strDir, "full_Zenvirix_Out.csv")).Skip(1)
+            Assert.True(Single.Parse(strLine.Split(","c)(3), Globalization.CultureInfo.InvariantCulture) >= 0, strLine)
+        Next
     End Sub
 
     <Fact>
@@ -142,7 +152,7 @@ Public Class ModelTests
         Dim objModel As SMWBM_IM.clsSMWBM_IM = NewIrrigationModel(strDir, New Date(2009, 12, 31))
         Dim sngPAR As Single = 0
 
-        objModel.ProcessTest(Nothing, AddressOf UpdateProgressBar, AddressOf UpdateTaskBar, AddressOf UpdateProgressInfo, False, -1, False, 0.5!, 40.0!, sngPAR, 0.2!)
+        Assert.True(objModel.ProcessTest(Nothing, AddressOf UpdateProgressBar, AddressOf UpdateTaskBar, AddressOf UpdateProgressInfo, False, -1, False, 0.5!, 40.0!, sngPAR, 0.2!))
 
         Dim arrTable() As String = File.ReadAllLines(Path.Combine(strDir, "p1_Zenvirix_Opt.csv"))
         Dim nAllowed As Integer = CInt(Math.Floor(0.2 * 3653))
@@ -154,6 +164,11 @@ Public Class ModelTests
         Assert.True(nFirst > 0)
         Assert.Equal(sngPAR.ToString("0.0", Globalization.CultureInfo.InvariantCulture), arrRows(nFirst)(1))
         Assert.True(CSng(arrRows(nFirst)(1)) - CSng(arrRows(nFirst - 1)(1)) < 0.21!)
+
+        ' Files that fail their checks end the search with no rate, and the search reports failure.
+        objModel.EndDateTime = New Date(2010, 6, 30)
+        Assert.False(objModel.ProcessTest(Nothing, AddressOf UpdateProgressBar, AddressOf UpdateTaskBar, AddressOf UpdateProgressInfo, False, -1, False, 0.5!, 40.0!, sngPAR, 0.2!))
+        Assert.Equal(-1.0!, sngPAR)
     End Sub
 
 End Class
