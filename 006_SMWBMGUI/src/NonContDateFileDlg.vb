@@ -227,10 +227,10 @@ Public Class NonContDateFileDlg
 
                     'Add this row to datarow
                     tData.Rows.Add(thisRow)
-                    ' Counts every field on the line, including ones dropped above.
+                    ' Counts the fields put in the row, not those dropped above.
                     ' ResizeColumns uses it as the number of columns to size.
-                    If arrLines.Length > nMaxNoColumnsReqd Then
-                        nMaxNoColumnsReqd = arrLines.Length
+                    If nLenRequired > nMaxNoColumnsReqd Then
+                        nMaxNoColumnsReqd = nLenRequired
                     End If
                     'Do we have another line that is part of this union??
 
@@ -371,7 +371,7 @@ fileError:
         CS1.Width = 35
         TS.GridColumnStyles.Add(CS1) 'remember to add the LineNo column style!
         '1. Declare the other column styles
-        Dim CS(tData.Columns.Count) As PaintedEmptyRowColumnStyle
+        Dim CS(tData.Columns.Count - 3) As PaintedEmptyRowColumnStyle
         ' Styles are added as LineNo then Col0 onward. This keeps style index ncol aligned
         ' with table column index ncol in ResizeColumns.
         For i = 0 To CS.Length - 1

@@ -282,7 +282,7 @@ Public Class OpenDataFileDlg
         If rdoDelimited.Checked Then
             'file is DELIMITED
             Dim cSplitChar As Char = GetDelimitingChar()
-            If cSplitChar = "" Then Return False
+            If cSplitChar = Chr(0) Then Return False
 
             'Go through the lines in the file until nothing left to read
             nRow = 0
@@ -436,7 +436,7 @@ FileError:
 
         If df.bDelimited Then
             Dim cSplitChar As Char = GetDelimitingChar()
-            If cSplitChar = "" Then
+            If cSplitChar = Chr(0) Then
                 MsgBox("Error:  The delimiting character is empty. Please select a valid delimiting character and try again.", MsgBoxStyle.OkOnly, "No delimiting character")
                 Return False
             End If
@@ -765,8 +765,8 @@ FileError:
         'The new Data File must have the properties listed below, so save them away
         DataFile.nStartLine = 1
         ' These settings describe the rewritten layout: comma-delimited lines with no header.
-        DataFile.nDateColumn = 0
-        DataFile.nDataColumn = 1
+        DataFile.nDateColumn = 1
+        DataFile.nDataColumn = 2
         DataFile.bDelimited = True
         DataFile.cDelimiter = ","c
 
@@ -1160,8 +1160,9 @@ BadCast:
         'If the check dates is true then check if the dates are continuous
         If Me.chkboxCheckDates.Checked = True Then bValidationOk = CheckDatesAreContinuous()
 
-        'If CheckDatesAreContinuous phase does not return false then Save values
-        If bValidationOk Then bValidationOk = SaveFormValues(DataFile)
+        'If CheckDatesAreContinuous phase does not return false then Save values; a rainfall
+        'file that passed the check has been rewritten, and keeps the layout of its new form
+        If bValidationOk And Not (Me.chkboxCheckDates.Checked And DataFile.fileType = clsDataFile.FileDataType.Rain) Then bValidationOk = SaveFormValues(DataFile)
 
         ' btnOk has DialogResult OK, so the form closes on click unless the result is reset to
         ' None here.

@@ -37,6 +37,9 @@ Public Class PaintedRowColumnStyle
         End If
 
         MyBase.Paint(g, bounds, source, rowNum, backBrush, foreBrush, alignToRight)
+        ' The brushes made above are released once the cell is painted.
+        If (rowNum = 0) Then backBrush.Dispose()
+        If (rowNum < arrColors.Count) Then foreBrush.Dispose()
 
     End Sub
 
@@ -61,7 +64,7 @@ Public Class PaintedEmptyRowColumnStyle
     Protected Overrides Sub Paint(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal source As CurrencyManager, ByVal rowNum As Integer, ByVal backBrush As Brush, ByVal foreBrush As Brush, ByVal alignToRight As Boolean)
         ' rowNum indexes dt.Rows directly, so grid rows must match the table's rows one for one
         ' and in the same order.
-        If (dt.Rows.Item(rowNum).Item(0) = "") Then
+        If (dt.Rows.Item(rowNum).Item(0).ToString = "") Then
             backBrush = New SolidBrush(col)
         End If
         MyBase.Paint(g, bounds, source, rowNum, backBrush, foreBrush, alignToRight)

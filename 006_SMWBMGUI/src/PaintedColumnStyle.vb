@@ -20,6 +20,7 @@ Public Class PaintedColumnStyle
         ' The grid's own background brush is discarded for every row.
         backBrush = New SolidBrush(backcolor)
         MyBase.Paint(g, bounds, source, rowNum, backBrush, foreBrush, alignToRight)
+        backBrush.Dispose()
 
     End Sub
 

@@ -126,12 +126,12 @@ Friend Class nrmUtilsClass
         Dim cmd As String = strEmailAddress
 
         If LCase(Left(cmd, 7)) <> "mailto:" Then cmd = "mailto:" & cmd
-        If Subject <> "" Then cmd &= "?subject=" & Subject
+        If Subject <> "" Then cmd &= "?subject=" & Uri.EscapeDataString(Subject)
         If Body <> "" Then
             ' The body starts the query with "?" when there is no subject, otherwise it is joined
             ' with "&".
             cmd &= IIf(Subject = "", "?", "&")
-            cmd &= "body=" & Body
+            cmd &= "body=" & Uri.EscapeDataString(Body)
             'vbLf is a line break - hasn't worked in email as yet
         End If
 

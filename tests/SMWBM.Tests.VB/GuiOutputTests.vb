@@ -440,6 +440,11 @@ Public Class GuiOutputTests
                 Assert.Equal(Path.Combine(strDir, "rain.csv"), arrSaved(Array.IndexOf(arrSaved, "RainFile") + 1))
                 Assert.Equal("100", arrSaved(Array.IndexOf(arrSaved, "PlantAvailableWater") + 1))
 
+                ' The program's end closes the graph window, which its close box only hides.
+                Dim eClosing As New FormClosingEventArgs(CloseReason.ApplicationExitCall, False)
+                Raise(GraphWindow(doc), "OnFormClosing", eClosing)
+                Assert.False(eClosing.Cancel)
+
                 ' The program's message loop ends: the quit the exit posted ends a loop at once.
                 Dim bTimedOut As Boolean = False
                 Dim objLoop As New ApplicationContext

@@ -64,8 +64,9 @@ Public Class GuiProjectTests
     Public Sub RainfallButtonChecksTheFileRewritesItAndPutsItIntoTheInputWindow()
         Dim strDir As String = ModelTests.DataFolder()
         Dim strRain As String = Path.Combine(strDir, "myrain.csv")
-        ' Jan to Mar 2000 with the 15th of January missing.
-        File.WriteAllLines(strRain, Enumerable.Range(0, 91).Where(Function(d) d <> 14).Select(Function(d) New Date(2000, 1, 1).AddDays(d).ToString("yyyy-MM-dd") & "," & (d Mod 7)))
+        ' Jan to Mar 2000 with the 15th of January missing, semicolon separated; the line after the
+        ' gap has more fields than the error window has columns.
+        File.WriteAllLines(strRain, Enumerable.Range(0, 91).Where(Function(d) d <> 14).Select(Function(d) New Date(2000, 1, 1).AddDays(d).ToString("yyyy-MM-dd") & ";" & (d Mod 7) & If(d = 15, String.Concat(Enumerable.Repeat(";0", 17)), "")))
         Using objAnswers As New ModalAnswers, frmMain As New MainWindow
             Dim doc As docSMWBMMain = GuiTests.GetDocument(frmMain)
             Dim strPreviewDate As String = Nothing, strVerified As String = Nothing
@@ -74,6 +75,7 @@ Public Class GuiProjectTests
             objAnswers.FileNames.Enqueue(strRain)
             objAnswers.DialogActions.Enqueue(Sub(frm)
                                                  Dim dlg As OpenDataFileDlg = CType(frm, OpenDataFileDlg)
+                                                 dlg.rdoSemiColon.Checked = True
                                                  strPreviewDate = dlg.txtboxDateSample.Text
                                                  strVerified = dlg.txtboxDateVerficiation.Text
                                                  dlg.btnOk.PerformClick()
@@ -102,6 +104,15 @@ Public Class GuiProjectTests
             Assert.Equal(90, File.ReadAllLines(Path.Combine(strDir, "myrain_bak.csv")).Length)
             Assert.Equal("myrain.csv", doc.frmInput.txtboxRainFile.Text)
             Assert.Equal(strDir & Path.DirectorySeparatorChar, doc.frmInput.txtboxProjFolder.Text)
+
+            ' Chosen again, the rewritten file is read with the layout of its rewrite.
+            objAnswers.FileNames.Enqueue(strRain)
+            objAnswers.DialogActions.Enqueue(Sub(frm)
+                                                 strVerified = CType(frm, OpenDataFileDlg).txtboxDateVerficiation.Text & " " & CType(frm, OpenDataFileDlg).txtboxDataVerficiation.Text
+                                                 frm.DialogResult = DialogResult.Cancel
+                                             End Sub)
+            ModalAnswers.Click(doc.frmInput.cmdRainFile)
+            Assert.Equal("Success Success", strVerified)
         End Using
     End Sub
 
@@ -135,6 +146,10 @@ Public Class GuiProjectTests
         File.WriteAllLines(Path.Combine(strDir, "short.wbmi"), arrLines.Take(40))
         ' An irrigation module of an earlier version wrote no efficiency factor.
         File.WriteAllLines(Path.Combine(strDir, "older.wbmi"), arrLines.Take(Array.IndexOf(arrLines, "EfficiencyFactor")))
+        ' Earlier versions wrote no groundwater lines AA and BB, or no irrigation module.
+        Dim nAA As Integer = Array.IndexOf(arrLines, "AA")
+        File.WriteAllLines(Path.Combine(strDir, "nogw.wbmi"), arrLines.Take(nAA).Concat(arrLines.Skip(nAA + 4)))
+        File.WriteAllLines(Path.Combine(strDir, "noim.wbmi"), arrLines.Take(Array.IndexOf(arrLines, "IRRIGATION MODULE DATA:")))
         Using objAnswers As New ModalAnswers, frmMain As New MainWindow
             Dim doc As docSMWBMMain = OpenProject(objAnswers, frmMain)
             doc.ProjLoad(Path.Combine(strDir, "none.wbmi"))
@@ -152,6 +167,13 @@ Public Class GuiProjectTests
             Assert.EndsWith(" - older.wbmi", frmMain.Text)
             Assert.Equal("20", doc.frmInput.txtboxWP.Text)
             Assert.Equal("1.0", doc.frmInput.txtboxEfficiencyFactor.Text)
+
+            For Each strOld As String In {"nogw.wbmi", "noim.wbmi"}
+                doc.ProjLoad(Path.Combine(strDir, strOld))
+                Assert.Empty(objAnswers.Messages)
+                Assert.EndsWith(" - " & strOld, frmMain.Text)
+                Assert.Equal(New Date(2004, 12, 31), doc.frmRun.dtpEndDate.Value.Date)
+            Next
         End Using
     End Sub
 
@@ -163,6 +185,10 @@ Public Class GuiProjectTests
             Assert.Equal({"70", "100", "110"}, {frm.txtboxWPmm.Text, frm.txtboxCDmm.Text, frm.txtboxADmm.Text})
             Dim bar As Steema.TeeChart.Styles.Series = frm.TChartSMC(0)
             Assert.Equal({0.0, 50, 20, 30, 10, 40}, Enumerable.Range(0, bar.YValues.Count).Select(Function(n) bar.YValues(n)))
+            ' The right axis names the wilting point, the two deficits and saturation at their levels.
+            Dim arrLabels = frm.TChartSMC.Axes.Right.Labels.Items
+            Assert.Equal({0.0, 70, 100, 110, 150}, arrLabels.Select(Function(l) l.Value))
+            Assert.Equal("100% - Saturation", arrLabels.Last().Text)
 
             ModalAnswers.Enter(frm.txtboxPAW, "80")
             Assert.Equal({"86", "110", "118"}, {frm.txtboxWPmm.Text, frm.txtboxCDmm.Text, frm.txtboxADmm.Text})

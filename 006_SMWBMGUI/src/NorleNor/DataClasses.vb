@@ -55,7 +55,7 @@ Namespace NorleNor
             If nYearsOfData < 1 Or (Not arrMALFList.Count = nYearsOfData) Then
                 MsgBox("There was an error calculating the Q5 statistic.  Please try again", _
                        MsgBoxStyle.Exclamation, "Q5 Calculation Failed")
-                sngMALF = CType(-1, Single)
+                CalcQ5 = CType(-1, Single)
             Else
                 Dim arrSortedArray As New ArrayList
                 ' Sorting a clone leaves arrMALFList in its original order.

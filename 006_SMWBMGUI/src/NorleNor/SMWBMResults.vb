@@ -408,7 +408,7 @@ ProcessError:
 
         dateStart = arrData(0)
 
-        sngTotalFlowInCMStep = arrData(nFlowColumn)
+        sngTotalFlowInCMStep = nrmUtils.TrimAndRemoveQuotes(arrData(nFlowColumn))
         arrTimeSeriesData.Add(sngTotalFlowInCMStep)
 
         dateTemp = CDate(arrData(0))
@@ -673,9 +673,9 @@ ProcessError:
         arrFlowDurationData(999) = arrSortedTimeSeriesData(nDataCount - 1)
 
         For i = 1 To 998
-            ' Keeps nFloor + 1 inside the list. With fewer than 1001 values, points from n - 2 to
-            ' 998 are not written and keep their previous value, which is zero after Initialise.
-            If i < (nDataCount - 2) Then
+            ' Keeps nFloor + 1 inside the list. With fewer than 1000 values, the points that sit
+            ' past the last pair of values take the largest value.
+            If i * singPos < (nDataCount - 1) Then
                 'within flow-duration graph so use proportion of two adjacent values if N/A.
                 nPos = i * singPos
                 nFloor = Math.Floor(nPos)
@@ -683,6 +683,8 @@ ProcessError:
                 sngUpperFlow = arrSortedTimeSeriesData(nFloor + 1)
                 sngLowerFlow = arrSortedTimeSeriesData(nFloor)
                 arrFlowDurationData(i) = sngLowerFlow + ((sngUpperFlow - sngLowerFlow) * sngRemainder)
+            Else
+                arrFlowDurationData(i) = arrSortedTimeSeriesData(nDataCount - 1)
             End If
         Next i
 
@@ -746,7 +748,7 @@ ProcessError:
 
         'Need enough data prior to first whole year to calculate 1st 7day minimum
         'post first whole year will not need extending as in the case of less data all the rest is covered.
-        nDaysUpToFirstDayOfAfter30June = MALF.dtStart.Subtract(datePosixStart).Days
+        nDaysUpToFirstDayOfAfter30June = MALF.dtStart.Subtract(dateStart).Days
 
         ' Fewer than 4 days before 1 July leaves no room for the window's 4 leading entries, so
         ' entries are inserted at the front. Example: 1 day before 1 July inserts 3. nTSoffset is

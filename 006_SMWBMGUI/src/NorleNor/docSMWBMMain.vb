@@ -445,7 +445,7 @@ RunError:
                 frmRun.UpdateStatusLabel("Run Failed!!")
                 Msg = _
                 "Unexpected SMWBM_IM Error: Check your start/end dates, run parameters and that all input/output files are closed, and retry." & _
-                vbCr & vbCr & "ERROR# " & Str(Err.Number) & ".   " & Err.Description & vbCr & vbCr & Msg
+                vbCr & vbCr & "ERROR# " & Str(Err.Number) & ".   " & Err.Description
                 MsgBox(Msg, , "SMWBM_IM Run Error")
             End If
             ' Exit Sub keeps RunError from running on into runIMError.
@@ -593,7 +593,7 @@ RunError:
 
                 Msg = _
                 "Unexpected SMWBM_IM Error: Check your start/end dates, run parameters and that all input/output files are closed, and retry." & _
-                vbCr & vbCr & "ERROR# " & Str(Err.Number) & ".   " & Err.Description & vbCr & vbCr & Msg
+                vbCr & vbCr & "ERROR# " & Str(Err.Number) & ".   " & Err.Description
                 MsgBox(Msg, , "SMWBM_IM Run Error")
             End If
             Exit Sub
@@ -955,7 +955,7 @@ CheckError:
             If Me.arrFileTokens.Count < 53 Then
                 'Nope, not enough lines of data
                 'Is this an old project file with strings enclosed in quotes?
-                If (CStr(Me.arrFileTokens(0))(0) = Chr(34)) And (Me.arrFileTokens.Count > 18) Then
+                If (CStr(Me.arrFileTokens(0))(0) = Chr(34)) And (Me.arrFileTokens.Count > 19) Then
                     'Converting an old file, so strip the quotes out. Assume general format won't change,
                     'So don't worry about bad strings in file, defaults will come in.
                     'Also do not complain about missing lines. User will be getting quite annoyed by now though!
@@ -1027,8 +1027,9 @@ CheckError:
                 If Me.arrFileTokens(nrmUtils.incr(i)) <> "QOBS" Then GoTo ErrorWithData
                 Me.objSWMWBM_InputParams.QOBS = CSng(Me.arrFileTokens(nrmUtils.incr(i)))
                 'Following two GW params may not be in data file, so don't flag a missing file error if they're not
-                If Me.arrFileTokens(nrmUtils.incr(i)) = "AA" Then Me.objSWMWBM_InputParams.AA = CSng(Me.arrFileTokens(nrmUtils.incr(i)))
-                If Me.arrFileTokens(nrmUtils.incr(i)) = "BB" Then Me.objSWMWBM_InputParams.BB = CSng(Me.arrFileTokens(nrmUtils.incr(i)))
+                'A keyword that is missing is not passed over, so the next check reads its line
+                If Me.arrFileTokens(i) = "AA" Then i += 1 : Me.objSWMWBM_InputParams.AA = CSng(Me.arrFileTokens(nrmUtils.incr(i)))
+                If Me.arrFileTokens(i) = "BB" Then i += 1 : Me.objSWMWBM_InputParams.BB = CSng(Me.arrFileTokens(nrmUtils.incr(i)))
                 If Me.arrFileTokens(nrmUtils.incr(i)) <> "RUN DATA:" Then GoTo ErrorWithData
                 If Me.arrFileTokens(nrmUtils.incr(i)) <> "StartDate" Then GoTo ErrorWithData
                 ' The flag is raised only across the two CDate calls. Any other error in
@@ -1049,8 +1050,8 @@ CheckError:
                 Me.objRunParams.bIncludeMeasuredFlow = CBool(Me.arrFileTokens(nrmUtils.incr(i)))
                 If Me.arrFileTokens(nrmUtils.incr(i)) <> "CalcStats" Then GoTo ErrorWithData
                 Me.objRunParams.bCalcStats = CBool(Me.arrFileTokens(nrmUtils.incr(i)))
-                ' Count >= i + 2 checks that both the keyword and value lines exist. Here i is 58,
-                ' so the file needs at least 60 lines (indices 58 and 59).
+                ' Count >= i + 2 checks that both the keyword and value lines exist. With AA and BB
+                ' present i is 58 here, so the file needs at least 60 lines (indices 58 and 59).
                 If Me.arrFileTokens.Count >= i + 2 Then
                     'This now line in data file - used to format measured flow page
                     If Me.arrFileTokens(nrmUtils.incr(i)) = "MeasuredFlowIsContinuousData" Then Me.objRunParams.bMeasuredFlowIsContinuousData = CBool(Me.arrFileTokens(nrmUtils.incr(i)))
@@ -1098,7 +1099,7 @@ CheckError:
                 Me.objSWMWBM_IM_InputParams.EFF = ""
 
                 'SMWBM_IM inputs
-                If Me.arrFileTokens(nrmUtils.incr(i)) = "IRRIGATION MODULE DATA:" Then
+                If Me.arrFileTokens.Count > i AndAlso Me.arrFileTokens(nrmUtils.incr(i)) = "IRRIGATION MODULE DATA:" Then
                     If Me.arrFileTokens(nrmUtils.incr(i)) = "PlantAvailableWater" Then
                         Me.objSWMWBM_IM_InputParams.PAW = CStr(Me.arrFileTokens(nrmUtils.incr(i)))
                     End If

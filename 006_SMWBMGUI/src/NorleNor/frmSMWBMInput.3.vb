@@ -199,9 +199,8 @@ Partial Public Class frmSMWBMInput
 
         Dim objTBox As TextBox = sender
 
-        ' Here the text is tested as given, so a short name is resolved against the current
-        ' directory, not strProjFolder.
-        If Not File.Exists(objTBox.Text) Then
+        ' The short name is resolved against strProjFolder, as the model runs resolve it.
+        If Not File.Exists(strProjFolder & objTBox.Text) Then
             MsgBox("Warning: The file " & objTBox.Text & " cannot be found.  Please re-enter a correct file.", , "File not found")
             objTBox.ForeColor = Color.Red
         Else
@@ -369,8 +368,9 @@ Partial Public Class frmSMWBMInput
                     objTbox.Text = "100"
                     txtboxAD.Text = "100"
                     bFixRequired = True
-                    GoTo ExitLeaveSub
-                ElseIf Not (txtboxCD.Text = "") Then
+                    fChecked = 100
+                End If
+                If Not (txtboxCD.Text = "") Then
                     Dim fCD As Single = CType(txtboxCD.Text, Single)
                     ' WP is pulled down to CD - 1, so WP stays below CD. Example: CD = 30, WP = 45
                     ' gives WP = 29. A CD of 0 is first raised to 1, so WP cannot drop below 0.
@@ -386,8 +386,7 @@ Partial Public Class frmSMWBMInput
                     End If
                 End If
 
-            ' AD is checked before WP, and the WP check sits in an ElseIf. So CD is compared with
-            ' WP only when AD is blank.
+            ' AD is checked before WP, so CD is compared with WP once it is within AD.
             Case "txtboxCD"
                 ' Capping CD at 100 also sets AD to 100, which keeps AD >= CD.
                 If fChecked > 100 Then
@@ -410,7 +409,8 @@ Partial Public Class frmSMWBMInput
                         bFixRequired = True
                         GoTo ExitLeaveSub
                     End If
-                ElseIf Not (txtboxWP.Text = "") Then
+                End If
+                If Not (txtboxWP.Text = "") Then
                     Dim fWP As Single = CType(txtboxWP.Text, Single)
                     ' CD is raised to WP + 1. A WP of 100 is first lowered to 99, so CD stays
                     ' within 100.

@@ -150,6 +150,7 @@ Partial Public Class frmSMWBMInput
                 If sglCD >= 100 Then
                     strWarnings &= "Minimum/Critical Deficit value (" & sglCD & ") not a valid percentage, so has been discarded" & vbCr
                     .CD = ""
+                    sglCD = 0
                     bInvalid = True
                 End If
             End If
@@ -269,17 +270,18 @@ Partial Public Class frmSMWBMInput
             ' The running total is the top of each stacked segment, which is the absolute level
             ' because each segment was added as a difference. With ST2=100, PAW=60, WPmm=45,
             ' CDmm=55 and ADmm=70 the segments are 40, 5, 10, 15 and 30, giving tops at 40, 45,
-            ' 55, 70 and 100. This reads series 0, so Bar1 must be the chart's first series.
-            num = num + TChartSMC(0).YValues.Item(1)
+            ' 55, 70 and 100; the labels go on the last four. This reads series 0, so Bar1 must be
+            ' the chart's first series.
+            num = num + TChartSMC(0).YValues.Item(1) + TChartSMC(0).YValues.Item(2)
             TChartSMC.Axes.Left.Labels.Items.Add(num, num.ToString("0.0") & " mm")
             TChartSMC.Axes.Right.Labels.Items.Add(num, "0% - Perm. Wilting Point")
-            num = num + TChartSMC(0).YValues.Item(2)
-            TChartSMC.Axes.Left.Labels.Items.Add(num, num.ToString("0.0") & " mm")
-            TChartSMC.Axes.Right.Labels.Items.Add(num, CriticalDeficit.ToString & "% - Critical Deficit")
             num = num + TChartSMC(0).YValues.Item(3)
             TChartSMC.Axes.Left.Labels.Items.Add(num, num.ToString("0.0") & " mm")
-            TChartSMC.Axes.Right.Labels.Items.Add(num, (AllowableDeficit.ToString & "% - Allowable Deficit"))
+            TChartSMC.Axes.Right.Labels.Items.Add(num, CriticalDeficit.ToString & "% - Critical Deficit")
             num = num + TChartSMC(0).YValues.Item(4)
+            TChartSMC.Axes.Left.Labels.Items.Add(num, num.ToString("0.0") & " mm")
+            TChartSMC.Axes.Right.Labels.Items.Add(num, (AllowableDeficit.ToString & "% - Allowable Deficit"))
+            num = num + TChartSMC(0).YValues.Item(5)
             TChartSMC.Axes.Left.Labels.Items.Add(num, num.ToString("0.0") & " mm")
             TChartSMC.Axes.Right.Labels.Items.Add(num, "100% - Saturation")
 

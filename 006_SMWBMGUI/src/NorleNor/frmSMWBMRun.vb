@@ -162,7 +162,7 @@ Public Class frmSMWBMRun
             Else
                 ' Each entry looks like "14:03:07.042  message", with milliseconds padded to three
                 ' digits.
-                Me.txtProgress.AppendText(Date.Now.ToString("HH:mm:ss.") & Date.Now.Millisecond.ToString("000") & "  " & text & vbCrLf)
+                Me.txtProgress.AppendText(Date.Now.ToString("HH:mm:ss.fff") & "  " & text & vbCrLf)
             End If
 
             Me.txtProgress.Refresh()

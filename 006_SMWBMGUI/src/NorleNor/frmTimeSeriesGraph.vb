@@ -120,6 +120,7 @@ Public Class frmTimeSeriesGraph
         dPercDistFromMidL = -dPercDistFromMidL
 
         nRangeL = CInt(TChartTS.Axes.Left.Maximum - TChartTS.Axes.Left.Minimum)
+        Dim nRangeR As Integer = CInt(TChartTS.Axes.Right.Maximum - TChartTS.Axes.Right.Minimum)
 
 
         ' Zoom
@@ -139,8 +140,8 @@ Public Class frmTimeSeriesGraph
         ' units.
         TChartTS.Axes.Bottom.Scroll(dPercDistFromMid * nRange * zPercent * 2, True)
         TChartTS.Axes.Left.Scroll(dPercDistFromMidL * nRangeL * zPercent * 2, True)
-        ' The right axis is moved by the amount worked out from the left axis's offset and range.
-        TChartTS.Axes.Right.Scroll(dPercDistFromMidL * nRangeL * zPercent * 2, True)
+        ' The right axis is moved by the left axis's offset over its own range.
+        TChartTS.Axes.Right.Scroll(dPercDistFromMidL * nRangeR * zPercent * 2, True)
 
         ' Repainting is held off until the zoom and all three scrolls are done, so the chart
         ' redraws only once.
@@ -298,6 +299,9 @@ Public Class frmTimeSeriesGraph
         TSFastLineSimulatedZenvirix.Clear()
         TSPointsMeasured.Clear()
         TSVolumeDailyIrrigation.Clear()
+        TSFastLineAllowableDeficit.Clear()
+        TSFastLineCriticalDeficit.Clear()
+        TSFastLineWiltingPoint.Clear()
     End Sub
 
     Public Sub PrintGraph(ByVal bPreview As Boolean)
@@ -391,7 +395,9 @@ Public Class frmTimeSeriesGraph
     End Sub
 
     Private Sub frmTimeSeriesGraph_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        ' Don't close the window, just hide it if the red "x" in the corner is clicked. 
+        ' Don't close the window, just hide it if the red "x" in the corner is clicked; the main
+        ' window closing or the program ending closes it.
+        If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
         Me.Hide()
         ' Cancelling keeps the form alive for reuse. The Dispose path that removes it from
         ' ResultsDoc.ViewList runs only when the form is disposed some other way.
