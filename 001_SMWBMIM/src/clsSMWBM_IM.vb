@@ -527,6 +527,8 @@ Public Class clsSMWBM_IM
 
         bCancelRun = False
         tsFullInterval = dttmEnd.Subtract(dttmStart)
+        ' -1 is left when the files fail their checks or no tested rate meets the tolerance.
+        sngPAR = -1
 
         'Open rain and evap files for reading - get file number and min time increment
         Dim rainData As DataFileStruct
@@ -556,7 +558,6 @@ Public Class clsSMWBM_IM
 
         If bChecks = False Then
             UpdateTaskBar("File checks failed!")
-            sngPAR = -1
             If IsNothing(swIrrOptFile) = False Then
                 swIrrOptFile.Close()
             End If
@@ -579,8 +580,6 @@ Public Class clsSMWBM_IM
         RainFileInfo.bConstantRainInterval = True
         RainFileInfo.tsMinTimeStep = New TimeSpan(24, 0, 0)
 
-        ' -1 is left when no tested rate meets the tolerance.
-        sngPAR = -1
         Dim pOrg As Single = PAR
         Dim pOrgHar As Single = HAR
 

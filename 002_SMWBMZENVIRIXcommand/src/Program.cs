@@ -87,7 +87,7 @@ namespace SMWBM_ZENVIRIX.command
                 cmdSWMWBM_IM_InputParams.KcType = "MONTHLY";
                 string[] strAppParts = options.Kc.Split(',');
                 cmdSWMWBM_IM_InputParams.KcMonthly = strAppParts;
-                if (strAppParts.Length != 12)
+                if (strAppParts.Length != 12 || !Array.TrueForAll(strAppParts, s => float.TryParse(s, out _)))
                 {
                     throw new Exception("--Kc error, should be either Fix value or Monthly values");
                 }
@@ -297,8 +297,7 @@ namespace SMWBM_ZENVIRIX.command
             for (int i = 0; i < 12; i++)
             {
                 float fltKc = 0f;
-                if (!float.TryParse(cmdSWMWBM_IM_InputParams.KcMonthly[i], out fltKc) && cmdSWMWBM_IM_InputParams.KcType == "MONTHLY")
-                    throw new Exception("--Kc error, should be either Fix value or Monthly values");
+                float.TryParse(cmdSWMWBM_IM_InputParams.KcMonthly[i], out fltKc);
                 theSMWBM_IM_Model.set_IM_Parameters(12 + i, fltKc);
             }
 
