@@ -66,10 +66,6 @@ namespace SMWBM.Common
 
             DateTime rainDate;
             double rainData;
-            long iDays;
-
-            TimeSpan span = endDate.Subtract(startDate);
-            iDays = span.Days;
 
             try
             {
@@ -90,7 +86,6 @@ namespace SMWBM.Common
                 using (reader)
                 {
 
-                    long fileLength = reader.BaseStream.Length;
                     string line = "";
 
                     reader.DiscardBufferedData();
@@ -137,9 +132,6 @@ namespace SMWBM.Common
                                     response.lastDate = rainDate;
                                     response.endDate = endDate;
                                     response.rowCount++;
-
-                                    double prog = ((double)response.rowCount / (double)iDays);
-
                                 }
                                 else
                                 {
@@ -200,15 +192,12 @@ namespace SMWBM.Common
                 using (inFile)
                 {
                     Stream strm = inFile.BaseStream;
-                    long fileLength = strm.Length;
 
                     // Skip to the start data row
                     strm.Seek(startRowIndex, SeekOrigin.Begin);
 
                     for (; counter < rowCount; counter++)
                     {
-                        double prog = ((double)counter / (double)rowCount);
-                        
                         if (parseRow(inFile.ReadLine(), out currDate, out value))
                         {
 
@@ -284,40 +273,32 @@ namespace SMWBM.Common
                 mid = (min + max) / 2;
 
                 new_mid = mid;
-                while (true)
+                using (var fStream = File.OpenRead(filePath))
                 {
-                    using (var fStream = File.OpenRead(filePath))
+                    
+                    fStream.Seek(new_mid, SeekOrigin.Begin);
+                    int ch = fStream.ReadByte();
+                    while (ch != '\n' && new_mid != 0)
                     {
-                        
+                        new_mid--;
                         fStream.Seek(new_mid, SeekOrigin.Begin);
-                        int ch = fStream.ReadByte();
-                        while (ch != '\n' && new_mid != 0)
-                        {
-                            new_mid--;
-                            fStream.Seek(new_mid, SeekOrigin.Begin);
-                            ch = fStream.ReadByte();
-                        }
+                        ch = fStream.ReadByte();
                     }
-                    if (new_mid != 0)
-                        new_mid++;
-                    break;
                 }
+                if (new_mid != 0)
+                    new_mid++;
 
                 long nxt_pos = mid;
 
-                while (true)
+                using (var fStream = File.OpenRead(filePath))
                 {
-                    using (var fStream = File.OpenRead(filePath))
+                    fStream.Seek(nxt_pos, SeekOrigin.Begin);
+                    int ch = fStream.ReadByte();
+                    while (ch != '\n' && nxt_pos != max)
                     {
-                        fStream.Seek(nxt_pos, SeekOrigin.Begin);
-                        int ch = fStream.ReadByte();
-                        while (ch != '\n' && nxt_pos != max)
-                        {
-                            nxt_pos++;
-                            ch = fStream.ReadByte();
-                        }
+                        nxt_pos++;
+                        ch = fStream.ReadByte();
                     }
-                    break;
                 }
 
                 // Read the value of the line at the mid position

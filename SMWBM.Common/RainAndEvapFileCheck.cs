@@ -6,9 +6,9 @@ namespace SMWBM.Common
     public class RainAndEvapFileCheck
     {
 
-        private const string RAINFALL_TILE = "RAINFALL";
+        private const string RAINFALL_TITLE = "RAINFALL";
         private const string RAINFALL_DESC = "Rainfall";
-        private const string EVAPORATION_TILE = "EVAPORATION";
+        private const string EVAPORATION_TITLE = "EVAPORATION";
         private const string EVAPORATION_DESC = "Evaporation";
 
         public struct LineData
@@ -35,12 +35,12 @@ namespace SMWBM.Common
             if (CheckDataFile(updateProgressBar, updateProgressInfo, 
                               dttmStart, dttmEnd,
                               rainFileInfo,
-                              RAINFALL_TILE, RAINFALL_DESC,
+                              RAINFALL_TITLE, RAINFALL_DESC,
                               out rainRangeCheck) &&
                 CheckDataFile(updateProgressBar, updateProgressInfo,
                               dttmStart, dttmEnd,
                               evapFileInfo,
-                              EVAPORATION_TILE, EVAPORATION_DESC,
+                              EVAPORATION_TITLE, EVAPORATION_DESC,
                               out evapRangeCheck))
             {
                 analyseDataIntervalResponse rainIntervalData = analyseTimeSeriesIntervals(
