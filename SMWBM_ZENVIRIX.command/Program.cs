@@ -31,7 +31,6 @@ namespace SMWBM_ZENVIRIX.command
                   {
                       Console.WriteLine("Error: Command param error!");
                   });
-                ;
             }
             catch (Exception ex)
             {
@@ -204,31 +203,31 @@ namespace SMWBM_ZENVIRIX.command
             //IM
             objArrayList.Add("IRRIGATION MODULE DATA:");
             objArrayList.Add("PlantAvailableWater");
-            objArrayList.Add(cmdSWMWBM_IM_InputParams.PAW.ToString());
+            objArrayList.Add(cmdSWMWBM_IM_InputParams.PAW);
             objArrayList.Add("AllowableDeficit");
-            objArrayList.Add(cmdSWMWBM_IM_InputParams.AD.ToString());
+            objArrayList.Add(cmdSWMWBM_IM_InputParams.AD);
             objArrayList.Add("MinimumCriticalDeficit");
-            objArrayList.Add(cmdSWMWBM_IM_InputParams.CD.ToString());
+            objArrayList.Add(cmdSWMWBM_IM_InputParams.CD);
             objArrayList.Add("PeakApplicationRate");
-            objArrayList.Add(cmdSWMWBM_IM_InputParams.PAR.ToString());
+            objArrayList.Add(cmdSWMWBM_IM_InputParams.PAR);
             objArrayList.Add("ApplicationDuration");
-            objArrayList.Add(cmdSWMWBM_IM_InputParams.AppD.ToString());
+            objArrayList.Add(cmdSWMWBM_IM_InputParams.AppD);
             objArrayList.Add("RainThreshold");
-            objArrayList.Add(cmdSWMWBM_IM_InputParams.RT.ToString());
+            objArrayList.Add(cmdSWMWBM_IM_InputParams.RT);
             objArrayList.Add("SeasonStart");
-            objArrayList.Add(cmdSWMWBM_IM_InputParams.irrStart.ToString());
+            objArrayList.Add(cmdSWMWBM_IM_InputParams.irrStart);
             objArrayList.Add("SeasonEnd");
-            objArrayList.Add(cmdSWMWBM_IM_InputParams.irrEnd.ToString());
+            objArrayList.Add(cmdSWMWBM_IM_InputParams.irrEnd);
             objArrayList.Add("CropCoefficientType");
             objArrayList.Add(cmdSWMWBM_IM_InputParams.KcType);
             objArrayList.Add("CropCoefficient");
-            objArrayList.Add(cmdSWMWBM_IM_InputParams.Kc.ToString());
+            objArrayList.Add(cmdSWMWBM_IM_InputParams.Kc);
             objArrayList.Add("CropCoefficientMonthly");
             objArrayList.AddRange(cmdSWMWBM_IM_InputParams.KcMonthly);
             objArrayList.Add("WiltingPoint");
-            objArrayList.Add(cmdSWMWBM_IM_InputParams.WP.ToString());
+            objArrayList.Add(cmdSWMWBM_IM_InputParams.WP);
             objArrayList.Add("EfficiencyFactor");
-            objArrayList.Add(cmdSWMWBM_IM_InputParams.EFF.ToString());
+            objArrayList.Add(cmdSWMWBM_IM_InputParams.EFF);
 
             //---------------------------------- save parameter
             //Start a new file
