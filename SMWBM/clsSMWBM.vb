@@ -1002,9 +1002,9 @@ Public Class clsSMWBM
         ' One soil-moisture step using the evaporation read from file. The stage order is
         ' interception, surface runoff, pondage evaporation, soil store, overflow, and each stage
         ' uses what the earlier ones left.
-        Dim bIsPiZero As Boolean
+        Dim bAllRainIntercepted As Boolean
 
-        bIsPiZero = False
+        bAllRainIntercepted = False
 
         '****************************Interception - second: evaporation*******************************
 
@@ -1015,28 +1015,28 @@ Public Class clsSMWBM
         ' Interception runs first and takes from that potential before any other stage.
         If PI > 0.0 Then
 
-            Dim d As Single
+            Dim PIS2 As Single   'Interception store at end of timestep
 
-            Dim bs As Single
+            Dim sngRainIntercepted As Single
 
-            d = PIS + sngRain - EvPot
+            PIS2 = PIS + sngRain - EvPot
 
-            ' Case where the interception store does not overflow. All rain stays in the store (bs
-            ' = rain, so the rain left is 0), and bIsPiZero then skips the surface runoff stage
-            ' for this step.
-            If d <= PI Then  'If there is a storage but it is not full
-                bIsPiZero = True
+            ' Case where the interception store does not overflow. All rain stays in the store
+            ' (sngRainIntercepted = rain, so the rain left is 0), and bAllRainIntercepted then skips
+            ' the surface runoff stage for this step.
+            If PIS2 <= PI Then  'If there is a storage but it is not full
+                bAllRainIntercepted = True
                 If EvPot > PIS + sngRain Then ' All available water (including rainfall) evaporated
 
                     EvAct = PIS + sngRain
-                    d = 0.0
+                    PIS2 = 0.0
                 Else
 
                     EvAct = EvPot
 
                 End If
 
-                bs = sngRain  ' All available water stored
+                sngRainIntercepted = sngRain  ' All available water stored
                 DPI_M = DPI_M + EvAct
 
             Else  ' If there is some spare water and the storage is full
@@ -1054,17 +1054,17 @@ Public Class clsSMWBM
                 End If
 
                 ' Store overflows. Rain is used to refill the store to PI and to replace what
-                ' evaporated; the rest passes on. Example: PI 2, PIS 1, rain 5, EvPot 0.5 gives bs
-                ' 1.5, 3.5 mm passing on, and PIS 2.
-                bs = EvAct + (PI - PIS)
+                ' evaporated; the rest passes on. Example: PI 2, PIS 1, rain 5, EvPot 0.5 gives
+                ' sngRainIntercepted 1.5, 3.5 mm passing on, and PIS 2.
+                sngRainIntercepted = EvAct + (PI - PIS)
 
-                d = PI
+                PIS2 = PI
                 DPI_M = DPI_M + EvAct
 
             End If
 
-            sngRain = sngRain - bs
-            PIS = d
+            sngRain = sngRain - sngRainIntercepted
+            PIS = PIS2
             EvPot = EvPot - EvAct
 
         End If
@@ -1074,7 +1074,7 @@ Public Class clsSMWBM
         Dim sngIF1 As Single
 
         'The following code runs if there is no interception storage screen (PI=0) or if the storage screen has remaining storage space
-        If bIsPiZero = False Then
+        If bAllRainIntercepted = False Then
 
             '***************************************Second stage - Input as surface flow******************************
 
@@ -1260,12 +1260,12 @@ Public Class clsSMWBM
     ''' </summary>
     Private Function RunMainModelTimeStep(ByVal sngRain As Single, ByVal sngDT As Single, ByVal nMonth As Integer) As Boolean
 
-        Dim bIsPiZero As Boolean
+        Dim bAllRainIntercepted As Boolean
 
         Dim EvapFA As Single   'Total evap (mm/timestep) from full area
         Dim PndEv1 As Single   'Total evap (mm/timestep) from pondage area
 
-        bIsPiZero = False
+        bAllRainIntercepted = False
 
         '****************************Interception - second: evaporation*******************************
 
@@ -1273,25 +1273,25 @@ Public Class clsSMWBM
 
         If PI > 0.0 Then
 
-            Dim d As Single
+            Dim PIS2 As Single   'Interception store at end of timestep
 
-            Dim bs As Single
+            Dim sngRainIntercepted As Single
 
-            d = PIS + sngRain - EvPot
+            PIS2 = PIS + sngRain - EvPot
 
-            If d <= PI Then  'If there is a storage but it is not full
-                bIsPiZero = True
+            If PIS2 <= PI Then  'If there is a storage but it is not full
+                bAllRainIntercepted = True
                 If EvPot > PIS + sngRain Then ' All available water (including rainfall) evaporated
 
                     EvAct = PIS + sngRain
-                    d = 0.0
+                    PIS2 = 0.0
                 Else
 
                     EvAct = EvPot
 
                 End If
 
-                bs = sngRain  ' All available water stored
+                sngRainIntercepted = sngRain  ' All available water stored
                 DPI_M = DPI_M + EvAct
 
             Else  ' If there is some spare water and the storage is full
@@ -1308,15 +1308,15 @@ Public Class clsSMWBM
 
                 End If
 
-                bs = EvAct + (PI - PIS)
+                sngRainIntercepted = EvAct + (PI - PIS)
 
-                d = PI
+                PIS2 = PI
                 DPI_M = DPI_M + EvAct
 
             End If
 
-            sngRain = sngRain - bs
-            PIS = d
+            sngRain = sngRain - sngRainIntercepted
+            PIS = PIS2
             EvPot = EvPot - EvAct
 
         End If
@@ -1326,7 +1326,7 @@ Public Class clsSMWBM
         Dim sngIF1 As Single
 
         'The following code runs if there is no interception storage screen (PI=0) or if the storage screen has remaining storage space
-        If bIsPiZero = False Then
+        If bAllRainIntercepted = False Then
 
             '***************************************Second stage - Input as surface flow******************************
 
