@@ -1532,8 +1532,8 @@ Public Class clsSMWBM
 
         Dim nMaxHour As Integer
 
-        Dim bs1 As Single
-        Dim bs2 As Single
+        Dim sngCumRain As Single
+        Dim sngPrevCumRain As Single
 
         Dim hourCount As Short
 
@@ -1566,15 +1566,15 @@ Public Class clsSMWBM
                     dr.arrsngRain(0) = CSng(0.2 * sngRain)
                     dr.arrsngRain(1) = CSng(0.8 * sngRain)
                 Case Else
-                    bs2 = 0.0
+                    sngPrevCumRain = 0.0
 
                     For hourCount = 1 To nMaxHour 'max is 24 hours so it fits time-step of rainfall file (i.e. this works with 3, 6, 12 or 24 hour time-steps of rainfall)
                         ' The cumulative share by hour h is h²/(h²+(n-h)²), which reaches 1 at h =
                         ' n, so all of the day's rain is handed out. Example: 10 mm over 4 hours
                         ' gives 1, 4, 4 and 1 mm.
-                        bs1 = CSng(sngRain * (hourCount ^ 2 / (hourCount ^ 2 + (nMaxHour - hourCount) ^ 2)))
-                        dr.arrsngRain(CInt(hourCount) - 1) = bs1 - bs2
-                        bs2 = bs1
+                        sngCumRain = CSng(sngRain * (hourCount ^ 2 / (hourCount ^ 2 + (nMaxHour - hourCount) ^ 2)))
+                        dr.arrsngRain(hourCount - 1) = sngCumRain - sngPrevCumRain
+                        sngPrevCumRain = sngCumRain
                     Next
             End Select
 
