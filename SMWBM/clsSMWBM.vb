@@ -1598,21 +1598,21 @@ Public Class clsSMWBM
 
     Public Function CreateOutputFile(ByVal Parent As Object, ByVal UpdateProgressInfo As UpdateProgressInfoFunc, ByVal bOutputStreamflowOnly As Boolean) As IO.StreamWriter
 
-        Dim LenFilename As Short
-        Dim ProjName As String  'string denoting the project name
+        Dim LenFolderPath As Short
+        Dim strOutputFileName As String  'string denoting the output file name
 
 
 
         ' The output goes next to the project file, with the extension dropped and
         ' "_Out.csv" added. Example: Catchment.wbmi becomes Catchment_Out.csv.
-        LenFilename = CShort(InStrRev(strProjectFileName, "\"))
-        ProjName = Left(strProjectFileName, LenFilename) & Mid(strProjectFileName, LenFilename + 1, Len(strProjectFileName) - (LenFilename + Len(IO.Path.GetExtension(strProjectFileName)))) & "_Out.csv"
+        LenFolderPath = CShort(InStrRev(strProjectFileName, "\"))
+        strOutputFileName = Left(strProjectFileName, LenFolderPath) & Mid(strProjectFileName, LenFolderPath + 1, Len(strProjectFileName) - (LenFolderPath + Len(IO.Path.GetExtension(strProjectFileName)))) & "_Out.csv"
 
         'Outputs the SMWBM_Output to a file     
         On Error GoTo HandleOutputError
 
 
-        Dim sw As System.IO.StreamWriter = New System.IO.StreamWriter(ProjName)
+        Dim sw As System.IO.StreamWriter = New System.IO.StreamWriter(strOutputFileName)
 
 
         ' The header columns must match, in order, the rows written by the run methods.
@@ -1651,7 +1651,7 @@ HandleOutputError:
         If sw IsNot Nothing Then sw.Close()
 
         ' After an error the function returns Nothing, which Process treats as a failed run.
-        UpdateProgressInfo.Invoke("Error: Output file " & ProjName & "could not be created!")
+        UpdateProgressInfo.Invoke("Error: Output file " & strOutputFileName & "could not be created!")
 
     End Function
 
@@ -1766,10 +1766,10 @@ HandleOutputError:
 
         ' FirstDay is read with CDate in the current culture. The result is the day count from
         ' FirstDay to the same day next month.
-        Dim sngNextMonth As String
-        sngNextMonth = CStr(DateAdd(DateInterval.Month, 1, CDate(FirstDay)))
+        Dim strNextMonth As String
+        strNextMonth = CStr(DateAdd(DateInterval.Month, 1, CDate(FirstDay)))
         'This function deducts the smaller date from the larger date and calculates the difference in days
-        DaysInMth = DateDiff(DateInterval.Day, CDate(FirstDay), CDate(sngNextMonth))
+        DaysInMth = DateDiff(DateInterval.Day, CDate(FirstDay), CDate(strNextMonth))
         '****************************************************
 
     End Function
