@@ -156,8 +156,7 @@ Public Class clsSMWBM
         ' assembly version.
         If System.Deployment.Application.ApplicationDeployment.IsNetworkDeployed Then
             With System.Deployment.Application.ApplicationDeployment.CurrentDeployment.CurrentVersion
-                Dim strClickOnceVersion As String = String.Format("{0}.{1}.{2}.{3}", .Major, .Minor, .Build, .Revision)
-                Return strClickOnceVersion
+                Return String.Format("{0}.{1}.{2}.{3}", .Major, .Minor, .Build, .Revision)
             End With
         Else
             Return System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString()
