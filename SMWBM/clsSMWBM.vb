@@ -1120,7 +1120,7 @@ Public Class clsSMWBM
 
             Else
 
-                sngIF1 = CSng(sngRain - z)
+                sngIF1 = sngRain - z
 
             End If
 
@@ -1364,7 +1364,7 @@ Public Class clsSMWBM
 
             Else
                 'The following eqn is from the Maidment book - SMWBM)
-                sngIF1 = CSng(sngRain - z)
+                sngIF1 = sngRain - z
 
             End If
 
