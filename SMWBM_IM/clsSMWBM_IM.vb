@@ -585,12 +585,12 @@ Public Class clsSMWBM_IM
 
         Dim arrResult As New ArrayList
 
-        Dim startIndex As Integer = -1
-        Dim endIndex As Integer = -1
+        Dim intStartDaysBelowWP As Integer = -1
+        Dim intEndDaysBelowWP As Integer = -1
 
 
-        startIndex = GetDBW(sngStartPAR, Parent, UpdateProgressBar, UpdateTaskBar, UpdateProgressInfo, swOutputFile, swIrrOutputFile, rainData, evapData, arrResult)
-        endIndex = GetDBW(sngEndPAR, Parent, UpdateProgressBar, UpdateTaskBar, UpdateProgressInfo, swOutputFile, swIrrOutputFile, rainData, evapData, arrResult)
+        intStartDaysBelowWP = GetDBW(sngStartPAR, Parent, UpdateProgressBar, UpdateTaskBar, UpdateProgressInfo, swOutputFile, swIrrOutputFile, rainData, evapData, arrResult)
+        intEndDaysBelowWP = GetDBW(sngEndPAR, Parent, UpdateProgressBar, UpdateTaskBar, UpdateProgressInfo, swOutputFile, swIrrOutputFile, rainData, evapData, arrResult)
         'Optimal
         Dim sngMidPAR As Single
         ' The allowed number of dry days is a fraction of the day count from the first GetDBW
@@ -598,7 +598,7 @@ Public Class clsSMWBM_IM
         Dim intOptMaxAllowFromWP As Integer = Math.Floor(sngTol * arrResult(0).TotalDays()) 'basic on the first total number of days
         ' Bisection runs only when the start rate fails the tolerance and the end rate meets
         ' it. It relies on dry days falling as the rate rises.
-        If (startIndex > intOptMaxAllowFromWP And endIndex <= intOptMaxAllowFromWP) Then
+        If (intStartDaysBelowWP > intOptMaxAllowFromWP And intEndDaysBelowWP <= intOptMaxAllowFromWP) Then
             ' The search stops once the bracket is under 0.2 mm, and midpoints are rounded to
             ' 0.1 mm. With Math.Round's ties-to-even, 17.5 and 20 give 187.5, which rounds to
             ' 188 and so 18.8.
