@@ -680,7 +680,7 @@ Public Class clsSMWBM_IM
         Dim zenvirixScheduled As Single = 23
         nLastMonth = 0
 
-        Dim rainToday As Single
+        Dim lastStepToday As Single
         Dim zenvirixToday As Single
         Dim zenvirixPotentialLast As Single
         Dim arrNoneZenvirixSMC As New ArrayList
@@ -696,10 +696,10 @@ Public Class clsSMWBM_IM
                         While ((rainStreamReader.EndOfStream = False And evapStreamReader.EndOfStream() = False) And (bEndDateReached = False) And bCancelRun = False)
                             'reset oper variables
                             ResetParams()
-                            Dim strTmp As String
-                            strTmp = rainStreamReader.ReadLine().Trim()
-                            If strTmp <> "" Then
-                                DataPreprocessor.parseRow(strTmp, datTempDate, dblRainTemp)
+                            Dim strRainLine As String
+                            strRainLine = rainStreamReader.ReadLine().Trim()
+                            If strRainLine <> "" Then
+                                DataPreprocessor.parseRow(strRainLine, datTempDate, dblRainTemp)
                                 DataPreprocessor.parseRow(evapStreamReader.ReadLine().Trim(), datEvapTempDate, dblEvapTemp)
                                 lr.sngRain = dblRainTemp
                                 lr.dttmDate = datTempDate
@@ -821,15 +821,15 @@ Public Class clsSMWBM_IM
 
                             zenvirixToday = 0
                             'dr.arrsngRain() has only 24 values, so the number of time steps is limited to 24
-                            rainToday = Max(zenvirixScheduled, dr.nLastHour)
-                            If rainToday > 23 Then
-                                rainToday = 23
+                            lastStepToday = Max(zenvirixScheduled, dr.nLastHour)
+                            If lastStepToday > 23 Then
+                                lastStepToday = 23
                             End If
                             ' Steps before the last each cover one hour, and the last step
                             ' takes the rest of the day. With a count of 6, steps 0 to 5 are
                             ' one hour each and step 6 covers 18/24 of a day.
-                            For n = 0 To rainToday
-                                If n = rainToday Then
+                            For n = 0 To lastStepToday
+                                If n = lastStepToday Then
                                     DT = (24 - n) / 24 'the last timestep gets the remainder
                                 End If
                                 If (n < zenvirixScheduled) Then
