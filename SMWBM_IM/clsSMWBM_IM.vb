@@ -934,9 +934,9 @@ Public Class clsSMWBM_IM
        ByRef rainData As DataFileStruct, ByRef evapData As DataFileStruct) As Boolean
 
         Dim bEndDateReached As Boolean = False
-        Dim irr As DisaggRainStruct
+        Dim dr As DisaggRainStruct
 
-        irr.arrsngRain = New Single(23) {}
+        dr.arrsngRain = New Single(23) {}
 
         Dim datTempDate As DateTime
         Dim datEvapTempDate As DateTime
@@ -959,13 +959,13 @@ Public Class clsSMWBM_IM
                             DataPreprocessor.parseRow(evapStreamReader.ReadLine(), datEvapTempDate, dblEvapTemp)
                             RainEvent.sngRain = dblRainTemp
                             RainEvent.dttmDate = datTempDate
-                            DisaggregateRainDay(irr, RainEvent.sngRain)
+                            DisaggregateRainDay(dr, RainEvent.sngRain)
                             nCurMonth = RainEvent.dttmDate.Month - 1
                             DT = HourAsFractionOfDay
                             Dim intindexCalc As Integer
                             For intindexCalc = 0 To 23
                                 ResetParams()
-                                RunMainModelTimeStepExtEvap(irr.arrsngRain(intindexCalc), DT, nCurMonth, dblEvapTemp, evapData.maxValue)
+                                RunMainModelTimeStepExtEvap(dr.arrsngRain(intindexCalc), DT, nCurMonth, dblEvapTemp, evapData.maxValue)
                                 'Get effective rainfall input to outflow calc and run outflow calcs 
                                 'Groundwater component
                                 RunGWStorageAndSWAttenuationCalcs(DT)
@@ -976,7 +976,7 @@ Public Class clsSMWBM_IM
                                     ' is shown as 01:00.
                                     swOutputFile.WriteLine("{0},{1},{2}", RainEvent.dttmDate.AddDays(intindexCalc * HourAsFractionOfDay + DT).ToString("dd/MM/yyyy HH:mm"), (GFmm + O2), Format(O2cumec, "0.000"))
                                 Else
-                                    swOutputFile.WriteLine("{0},{1},{2},{3},{4},{5},{6},{7},{8},{9},{10},{11},{12},{13},{14}", RainEvent.dttmDate.AddDays(intindexCalc * HourAsFractionOfDay + DT).ToString("dd/MM/yyyy HH:mm"), irr.arrsngRain(intindexCalc), dblEvapTemp, "NA", S1, SEvT, PndStor, PndEvT, PIS, DPI_M, Perc, GWS, TSurfI, GFmm, O2)
+                                    swOutputFile.WriteLine("{0},{1},{2},{3},{4},{5},{6},{7},{8},{9},{10},{11},{12},{13},{14}", RainEvent.dttmDate.AddDays(intindexCalc * HourAsFractionOfDay + DT).ToString("dd/MM/yyyy HH:mm"), dr.arrsngRain(intindexCalc), dblEvapTemp, "NA", S1, SEvT, PndStor, PndEvT, PIS, DPI_M, Perc, GWS, TSurfI, GFmm, O2)
                                 End If
 
                             Next
@@ -1068,9 +1068,9 @@ Public Class clsSMWBM_IM
 
         Dim n As Integer
         Dim dttmCurrent As DateTime = dttmStart
-        Dim irr As DisaggRainStruct
+        Dim dr As DisaggRainStruct
         Dim sngRainToday As Single
-        irr.arrsngRain = New Single(23) {}
+        dr.arrsngRain = New Single(23) {}
 
         Dim bEndDateReached As Boolean = False
         Dim bEndOfFile As Boolean = False
@@ -1092,18 +1092,18 @@ Public Class clsSMWBM_IM
                 Else
                     sngRainToday = 0
                 End If
-                DisaggregateRainDay(irr, sngRainToday)
+                DisaggregateRainDay(dr, sngRainToday)
 
                 nCurMonth = dttmCurrent.Month - 1
                 DT = HourAsFractionOfDay
 
-                For n = 0 To irr.nLastHour
+                For n = 0 To dr.nLastHour
 
-                    If n = irr.nLastHour Then
+                    If n = dr.nLastHour Then
                         DT = (24 - n) / 24
                     End If
 
-                    RunMainModelTimeStep(irr.arrsngRain(n), DT, nCurMonth)
+                    RunMainModelTimeStep(dr.arrsngRain(n), DT, nCurMonth)
 
                 Next n
 
@@ -1157,11 +1157,11 @@ Public Class clsSMWBM_IM
 
         Dim n As Integer
         Dim dttmCurrent As DateTime = dttmStart
-        Dim irr As DisaggRainStruct
+        Dim dr As DisaggRainStruct
 
         Dim bEndDateReached As Boolean = False
         Dim bEndOfFile As Boolean = False
-        irr.arrsngRain = New Single(23) {}
+        dr.arrsngRain = New Single(23) {}
         O2 *= HourAsFractionOfDay
 
         While (bEndOfFile = False And bEndDateReached = False And bCancelRun = False)
@@ -1171,9 +1171,9 @@ Public Class clsSMWBM_IM
                 'interval
 
                 If dttmCurrent = RainEvent.dttmDate Then
-                    DisaggregateRainDay(irr, RainEvent.sngRain)
+                    DisaggregateRainDay(dr, RainEvent.sngRain)
                 Else
-                    DisaggregateRainDay(irr, 0)
+                    DisaggregateRainDay(dr, 0)
                 End If
 
                 nCurMonth = dttmCurrent.Month - 1
@@ -1182,7 +1182,7 @@ Public Class clsSMWBM_IM
                     'reset oper variables
                     ResetParams()
                     'input hour specific rain
-                    RunMainModelTimeStep(irr.arrsngRain(n), DT, nCurMonth)
+                    RunMainModelTimeStep(dr.arrsngRain(n), DT, nCurMonth)
                     'Get effective rainfall input to outflow calc and run outflow calcs 
                     'Groundwater component
                     RunGWStorageAndSWAttenuationCalcs(DT)
@@ -1194,7 +1194,7 @@ Public Class clsSMWBM_IM
                     Else
                         swOutputFile.WriteLine("{0},{1},{2},{3},{4},{5},{6},{7},{8},{9},{10},{11}", _
                                                dttmCurrent.AddDays(n * HourAsFractionOfDay + DT).ToString("dd/MM/yyyy HH:mm"), _
-                                               irr.arrsngRain(n), _
+                                               dr.arrsngRain(n), _
                                                S1, PndStor, PndEvT, _
                                                GWS, TSurfI, Perc, SEvT, _
                                                DPI_M, GFmm, O2)
