@@ -1456,12 +1456,11 @@ Public Class clsSMWBM_IM
 
         'Interception component 
         Dim bInterception As Boolean = False
-        ' Daily evaporation from the file is scaled to the step. For example, 4.8 mm with a
-        ' step of 1/24 gives 0.2 mm.
-        Dim PEMaxAdjusted As Single = evaporation * sngDT
         Dim TRPI As Single
         Dim TIPI As Single
-        EvPot = PEMaxAdjusted
+        ' Daily evaporation from the file is scaled to the step. For example, 4.8 mm with a
+        ' step of 1/24 gives 0.2 mm.
+        EvPot = evaporation * sngDT
         ' PI is the interception capacity and PIS the amount currently held. If the store plus
         ' rain, less potential evaporation, stays within capacity, all the rain is held. The
         ' store then gives up at most what it holds plus the rain.
@@ -1544,10 +1543,8 @@ BeyondSTD1:
 
         'Pond Evaporation component
         If PndStor > 0.0 Then
-            Dim EvaporationConstant As Single
             Dim PndEv As Single
-            EvaporationConstant = EvPot
-            Select Case EvaporationConstant
+            Select Case EvPot
                 Case 0
                     PndEv = 0
                 Case Is < PndStor
@@ -1723,10 +1720,8 @@ BeyondSTD1:
 
         'Pond Evaporation component
         If PndStor > 0.0 Then
-            Dim EvaporationConstant As Single
             Dim PndEv As Single
-            EvaporationConstant = EvPot
-            Select Case EvaporationConstant
+            Select Case EvPot
                 Case 0
                     PndEv = 0
                 Case Is < PndStor
