@@ -1563,20 +1563,20 @@ BeyondSTD1:
         If EvPot = 0.0 Then
             SEv0 = 0
         Else
-            Dim sgnMonthlyKC As Single = 0
+            Dim sngMonthlyKc As Single = 0
             If KcType = False Then
                 ' ONE SET OF KCS
-                sgnMonthlyKC = Kc
+                sngMonthlyKc = Kc
             Else
                 ' SET OF KCS FOR EACH YEAR
-                sgnMonthlyKC = KcMonthly(nMonth)
+                sngMonthlyKc = KcMonthly(nMonth)
             End If
             ' With R = 1, soil evaporation scales with the square root of relative moisture;
             ' otherwise it scales linearly. At S1/ST 0.25 the factors are 0.5 and 0.25.
             If R = 1 Then
-                SEv0 = sgnMonthlyKC * EvPot * Sqrt(S1 / ST)
+                SEv0 = sngMonthlyKc * EvPot * Sqrt(S1 / ST)
             Else
-                SEv0 = sgnMonthlyKC * EvPot * (S1 / ST)
+                SEv0 = sngMonthlyKc * EvPot * (S1 / ST)
             End If
             If SEv0 <= 0 Then
                 SEv0 = 0
