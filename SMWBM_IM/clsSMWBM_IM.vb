@@ -1857,7 +1857,7 @@ BeyondSTD1:
 
     Private Sub DisaggregateRainDay(ByRef dr As DisaggRainStruct, ByVal sngRain As Single)
 
-        Dim intTemp As Integer
+        Dim nMaxHour As Integer
         Dim nHour As Short
         Dim sngCurQ, sngPrevQ As Single
 
@@ -1876,15 +1876,15 @@ BeyondSTD1:
 
         ' Rain duration in hours is AA + BB*rain, rounded by CShort and then clamped to 1 to
         ' 24.
-        intTemp = CShort(AA + BB * sngRain)
+        nMaxHour = CShort(AA + BB * sngRain)
 
-        If intTemp < 1 Then
-            intTemp = 1
-        ElseIf intTemp > 24 Then
-            intTemp = 24
+        If nMaxHour < 1 Then
+            nMaxHour = 1
+        ElseIf nMaxHour > 24 Then
+            nMaxHour = 24
         End If
 
-        Select Case intTemp
+        Select Case nMaxHour
             Case 1
                 dr.arrsngRain(0) = sngRain
             Case 2
@@ -1894,11 +1894,11 @@ BeyondSTD1:
             Case Is > 2
                 'New hourly irregular discharge equation
                 sngPrevQ = 0
-                For nHour = 1 To intTemp
+                For nHour = 1 To nMaxHour
                     ' The cumulative share after hour h is h²/(h²+(N−h)²), which reaches the
                     ' full depth at h = N, and the hourly depth is the difference between
                     ' successive shares. For N 4 and 10 mm the hours get 1, 4, 4 and 1.
-                    sngCurQ = sngRain * (nHour ^ 2 / (nHour ^ 2 + (intTemp - nHour) ^ 2))
+                    sngCurQ = sngRain * (nHour ^ 2 / (nHour ^ 2 + (nMaxHour - nHour) ^ 2))
                     dr.arrsngRain(nHour - 1) = sngCurQ - sngPrevQ
                     sngPrevQ = sngCurQ
                 Next
@@ -1906,8 +1906,8 @@ BeyondSTD1:
 
         ' For events shorter than 24 hours, slot N is zeroed and becomes the dry remainder
         ' step. A 24-hour event ends on slot 23 with no remainder.
-        If intTemp < 24 Then
-            dr.nLastHour = intTemp
+        If nMaxHour < 24 Then
+            dr.nLastHour = nMaxHour
             dr.arrsngRain(dr.nLastHour) = 0
         Else
             dr.nLastHour = 23
