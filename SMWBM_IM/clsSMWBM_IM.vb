@@ -1809,16 +1809,16 @@ BeyondSTD1:
 
         'Surface water flow component
         Dim I1 As Single
-        Dim O22 As Single
+        Dim O1 As Single
         ' Routing uses the previous input I1, kept in the field I2 from the last call, and the
         ' current TSurfI. With TL 1.5, C1 is 0.5 and C2 is 0.25. Call this once per step,
         ' after the soil step, because each call advances the stored input.
         I1 = I2
-        O22 = O2
+        O1 = O2
         I2 = TSurfI
         Dim C1T As Single = C1 * sngDT
         Dim C2T As Single = C2 * sngDT
-        O2 = C1T * (I1 - O22) + C2T * (I2 - I1) + O22
+        O2 = C1T * (I1 - O1) + C2T * (I2 - I1) + O1
         ' Routed flow is clamped at zero when the difference terms would drive it negative.
         If O2 < 0.0 Then
             O2 = 0
