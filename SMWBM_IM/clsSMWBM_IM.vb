@@ -2028,26 +2028,26 @@ CreateIrrOutputError:
 
 
 
-        Dim newStart As String
+        Dim strTotals As String
 
         Dim i As Integer = 1
-        Dim itemAvgt As String
+        Dim strReturnPeriods As String
 
         Dim history() As Single = New Single(11) {}
 
 
-        newStart = IMOutput.sngIrrigation(0)
+        strTotals = IMOutput.sngIrrigation(0)
         history(0) = IMOutput.sngIrrigation(0)
         If (IMOutput.sngValidDays(0) = 0) Then
-            itemAvgt = "0"
+            strReturnPeriods = "0"
         Else
             If (IMOutput.sngIrrigationDays(0) = 0) Then
-                itemAvgt = "0"
+                strReturnPeriods = "0"
             Else
                 ' The average return period is valid days divided by irrigation days. For
                 ' example, 31 days with 4 irrigation days gives 7.75. A zero in either count
                 ' is written as 0.
-                itemAvgt = (IMOutput.sngValidDays(0)) / (IMOutput.sngIrrigationDays(0))
+                strReturnPeriods = (IMOutput.sngValidDays(0)) / (IMOutput.sngIrrigationDays(0))
             End If
         End If
         ' Counters are cleared after each row, so every row holds only the months since the
@@ -2057,22 +2057,22 @@ CreateIrrOutputError:
         IMOutput.sngValidDays(0) = 0
         For i = i To 11 Step 1
 
-            newStart = newStart & "," & IMOutput.sngIrrigation(i)
+            strTotals = strTotals & "," & IMOutput.sngIrrigation(i)
             history(i) = IMOutput.sngIrrigation(i)
             If (IMOutput.sngValidDays(i) = 0) Then
-                itemAvgt += ",0"
+                strReturnPeriods += ",0"
             Else
                 If (IMOutput.sngIrrigationDays(i) = 0) Then
-                    itemAvgt += ",0"
+                    strReturnPeriods += ",0"
                 Else
-                    itemAvgt += "," & (IMOutput.sngValidDays(i)) / (IMOutput.sngIrrigationDays(i))
+                    strReturnPeriods += "," & (IMOutput.sngValidDays(i)) / (IMOutput.sngIrrigationDays(i))
                 End If
             End If
             IMOutput.sngIrrigation(i) = 0
             IMOutput.sngIrrigationDays(i) = 0
             IMOutput.sngValidDays(i) = 0
         Next i
-        swIrrOutputFile.WriteLine("{0},,{1},,{2},", dttmDate.ToString("yyyy"), newStart, itemAvgt)
+        swIrrOutputFile.WriteLine("{0},,{1},,{2},", dttmDate.ToString("yyyy"), strTotals, strReturnPeriods)
         ' Each row's monthly totals are kept for Percentile.
         arrYearOutput.Add(history)
     End Sub
