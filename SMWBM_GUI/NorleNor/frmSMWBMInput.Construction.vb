@@ -1,7 +1,6 @@
 Imports System.ComponentModel
-Imports SMWBM_Core.SMWBM
-Imports SMWBM_Common
-Imports SMWBM.clsIOFun
+Imports SMWBM
+Imports SMWBM.Common
 
 Namespace NorleNor
 

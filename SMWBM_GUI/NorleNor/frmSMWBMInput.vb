@@ -2,7 +2,6 @@ Imports System.Net.NetworkInformation
 Imports System.Drawing.Printing
 Imports SMWBM.Common
 Imports SMWBM
-Imports SMWBM_GUI.SMWBM_Main
 Imports SMWBM_IM
 Imports System.ComponentModel
 Imports System.Xml.Serialization
