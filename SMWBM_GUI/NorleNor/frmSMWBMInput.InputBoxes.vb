@@ -487,7 +487,7 @@ ExitLeaveSub:
 
     End Sub
 
-    Private Sub txtboxDeficitValues_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Private Sub txtboxDeficitValues_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) _
             Handles txtboxST2.Leave, _
                     txtboxPAW.Leave, _
                     txtboxAD.Leave, _
@@ -501,7 +501,7 @@ ExitLeaveSub:
 
     End Sub
 
-    Private Sub txtboxQOBS_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Private Sub txtboxQOBSInputs_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) _
             Handles txtboxArea.Leave, _
                     txtboxFT.Leave
 
@@ -510,7 +510,7 @@ ExitLeaveSub:
 
     End Sub
 
-    Private Sub txtboxOtherValues_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Private Sub txtboxOtherValues_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) _
             Handles txtboxAppD.Leave, _
                     txtboxPAR.Leave, _
                     txtboxRT.Leave
@@ -523,7 +523,7 @@ ExitLeaveSub:
     ''' This handler runs on Leave. The shared flag is raised during the copy so that any handler
     ''' testing bIgnoreTextChange skips the programmatic change.
     ''' </summary>
-    Private Sub txtboxST2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtboxST2.Leave
+    Private Sub txtboxST2_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtboxST2.Leave
         If Not bIgnoreTextChange Then
             bIgnoreTextChange = True
             ' ST and ST2 show the same capacity. An edit to either one is copied to the other.
@@ -534,7 +534,7 @@ ExitLeaveSub:
         End If
     End Sub
 
-    Private Sub txtboxST_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtboxST.Leave
+    Private Sub txtboxST_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtboxST.Leave
         If Not bIgnoreTextChange Then
             bIgnoreTextChange = True
             txtboxST2.Text = txtboxST.Text
