@@ -260,30 +260,30 @@ Partial Public Class frmSMWBMInput
             ' example, ST2=100 gives an axis maximum of 100.5.
             TChartSMC.Axes.Left.Maximum = SaturationLevel * 1.005
             TChartSMC.Axes.Right.Maximum = SaturationLevel * 1.005
-            Dim num As Single = 0
+            Dim SegmentTop As Single = 0
             ' The labels are rebuilt from scratch on each update so that old positions don't
             ' remain.
             TChartSMC.Axes.Left.Labels.Items.Clear()
             TChartSMC.Axes.Right.Labels.Items.Clear()
-            TChartSMC.Axes.Left.Labels.Items.Add(num, "0.0 mm")
-            TChartSMC.Axes.Right.Labels.Items.Add(num, " ")
+            TChartSMC.Axes.Left.Labels.Items.Add(SegmentTop, "0.0 mm")
+            TChartSMC.Axes.Right.Labels.Items.Add(SegmentTop, " ")
             ' The running total is the top of each stacked segment, which is the absolute level
             ' because each segment was added as a difference. With ST2=100, PAW=60, WPmm=45,
             ' CDmm=55 and ADmm=70 the segments are 40, 5, 10, 15 and 30, giving tops at 40, 45,
             ' 55, 70 and 100; the labels go on the last four. This reads series 0, so Bar1 must be
             ' the chart's first series.
-            num = num + TChartSMC(0).YValues.Item(1) + TChartSMC(0).YValues.Item(2)
-            TChartSMC.Axes.Left.Labels.Items.Add(num, num.ToString("0.0") & " mm")
-            TChartSMC.Axes.Right.Labels.Items.Add(num, "0% - Perm. Wilting Point")
-            num = num + TChartSMC(0).YValues.Item(3)
-            TChartSMC.Axes.Left.Labels.Items.Add(num, num.ToString("0.0") & " mm")
-            TChartSMC.Axes.Right.Labels.Items.Add(num, CriticalDeficit.ToString & "% - Critical Deficit")
-            num = num + TChartSMC(0).YValues.Item(4)
-            TChartSMC.Axes.Left.Labels.Items.Add(num, num.ToString("0.0") & " mm")
-            TChartSMC.Axes.Right.Labels.Items.Add(num, (AllowableDeficit.ToString & "% - Allowable Deficit"))
-            num = num + TChartSMC(0).YValues.Item(5)
-            TChartSMC.Axes.Left.Labels.Items.Add(num, num.ToString("0.0") & " mm")
-            TChartSMC.Axes.Right.Labels.Items.Add(num, "100% - Saturation")
+            SegmentTop = SegmentTop + TChartSMC(0).YValues.Item(1) + TChartSMC(0).YValues.Item(2)
+            TChartSMC.Axes.Left.Labels.Items.Add(SegmentTop, SegmentTop.ToString("0.0") & " mm")
+            TChartSMC.Axes.Right.Labels.Items.Add(SegmentTop, "0% - Perm. Wilting Point")
+            SegmentTop = SegmentTop + TChartSMC(0).YValues.Item(3)
+            TChartSMC.Axes.Left.Labels.Items.Add(SegmentTop, SegmentTop.ToString("0.0") & " mm")
+            TChartSMC.Axes.Right.Labels.Items.Add(SegmentTop, CriticalDeficit.ToString & "% - Critical Deficit")
+            SegmentTop = SegmentTop + TChartSMC(0).YValues.Item(4)
+            TChartSMC.Axes.Left.Labels.Items.Add(SegmentTop, SegmentTop.ToString("0.0") & " mm")
+            TChartSMC.Axes.Right.Labels.Items.Add(SegmentTop, (AllowableDeficit.ToString & "% - Allowable Deficit"))
+            SegmentTop = SegmentTop + TChartSMC(0).YValues.Item(5)
+            TChartSMC.Axes.Left.Labels.Items.Add(SegmentTop, SegmentTop.ToString("0.0") & " mm")
+            TChartSMC.Axes.Right.Labels.Items.Add(SegmentTop, "100% - Saturation")
 
             For lLoopindex = 0 To (TChartSMC.Axes.Right.Labels.Items.Count - 1)
                 TChartSMC.Axes.Right.Labels.Items.Item(lLoopindex).Font.Size = 6
