@@ -470,7 +470,7 @@ FileError:
 
             'test the initial date and data for errors in formatting
             bPrevLineRecorded = True
-            TestCurrentDateAndValue(strCurrentDate, dtCurrentDate, Nothing, bPrevLineRecorded, strCurrentData, nLineNo, nLastLine, arrErrors)
+            TestCurrentDateAndValue(strCurrentDate, dtLastDate, Nothing, bPrevLineRecorded, strCurrentData, nLineNo, nLastLine, arrErrors)
 
             ' Reading stops once there are more than 199 entries, which bounds the list handed to
             ' NonContDateFileDlg.
@@ -488,11 +488,10 @@ FileError:
                     strCurrentData = asData(nDataCol)
                 End If
 
-                ' The argument names are crossed here. dtLastDate receives this line's date and
-                ' dtCurrentDate passes in the previous one. The copy below carries this line's
-                ' date forward as the previous date.
-                TestCurrentDateAndValue(strCurrentDate, dtLastDate, dtCurrentDate, bPrevLineRecorded, strCurrentData, nLineNo, nLastLine, arrErrors)
-                dtCurrentDate = dtLastDate
+                ' dtCurrentDate receives this line's date and dtLastDate passes in the previous
+                ' one. The copy below carries this line's date forward as the previous date.
+                TestCurrentDateAndValue(strCurrentDate, dtCurrentDate, dtLastDate, bPrevLineRecorded, strCurrentData, nLineNo, nLastLine, arrErrors)
+                dtLastDate = dtCurrentDate
             End While
 
         Else
@@ -513,7 +512,7 @@ FileError:
             strCurrentDate = GetTokenInString(strInputLine, nCharStartDate, nCharsPerCol)
             strCurrentData = GetTokenInString(strInputLine, nCharStartData, nCharsPerCol)
             bPrevLineRecorded = True
-            TestCurrentDateAndValue(strCurrentDate, dtCurrentDate, Nothing, bPrevLineRecorded, strCurrentData, nLineNo, nLastLine, arrErrors)
+            TestCurrentDateAndValue(strCurrentDate, dtLastDate, Nothing, bPrevLineRecorded, strCurrentData, nLineNo, nLastLine, arrErrors)
 
             'Go through the rest of the lines in the file
             While Not (EOF(nFile) Or arrErrors.Count > 199)
@@ -523,8 +522,8 @@ FileError:
                 strCurrentDate = GetTokenInString(strInputLine, nCharStartDate, nCharsPerCol)
                 strCurrentData = GetTokenInString(strInputLine, nCharStartData, nCharsPerCol)
 
-                TestCurrentDateAndValue(strCurrentDate, dtLastDate, dtCurrentDate, bPrevLineRecorded, strCurrentData, nLineNo, nLastLine, arrErrors)
-                dtCurrentDate = dtLastDate
+                TestCurrentDateAndValue(strCurrentDate, dtCurrentDate, dtLastDate, bPrevLineRecorded, strCurrentData, nLineNo, nLastLine, arrErrors)
+                dtLastDate = dtCurrentDate
             End While
 
         End If
