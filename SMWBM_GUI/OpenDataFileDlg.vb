@@ -1086,11 +1086,11 @@ BadCast:
         '4.  Is the data invalid (cant convert to a number)
 
         Dim bFoundError As Boolean = False
-        Static stime As TimeSpan
+        Static tsInterval As TimeSpan
 
-        ' stime is Static and outlives the call, so a call with no previous date, the first line
-        ' of a check, resets the interval.
-        If dtLastDate = Nothing Then stime = TimeSpan.Zero
+        ' tsInterval is Static and outlives the call, so a call with no previous date, the first
+        ' line of a check, resets the interval.
+        If dtLastDate = Nothing Then tsInterval = TimeSpan.Zero
 
         'check if the date has not been specified -- this occurs if the last read date is ""
         Dim ddError As NonContDateFileDlg.DateDataError
@@ -1114,11 +1114,11 @@ BadCast:
                 ' The step comes from the first pair of valid dates and is kept once it is
                 ' non-zero. Every later date must equal the previous one plus that step; with a
                 ' one-day step, a date two days after the previous one fails.
-                If dtLastDate <> Nothing And stime = TimeSpan.Zero Then
+                If dtLastDate <> Nothing And tsInterval = TimeSpan.Zero Then
                     'once we have read three dates, then the increment between dates is the same and no longer zero
-                    stime = dtCurrentDate.Subtract(dtLastDate) 'Store the interval between the current and previous date
+                    tsInterval = dtCurrentDate.Subtract(dtLastDate) 'Store the interval between the current and previous date
                 End If
-                If dtLastDate <> Nothing And dtCurrentDate <> dtLastDate.Add(stime) Then
+                If dtLastDate <> Nothing And dtCurrentDate <> dtLastDate.Add(tsInterval) Then
                     'the date difference between lines is not equal to the first time difference (assuming that it is non zero)
                     bFoundError = True
                     ddError.sReason = NonContDateFileDlg.sErrorReason.NonContinuousDate
