@@ -68,7 +68,7 @@ Public Class OpenDataFileDlg
     Private Sub textboxChar_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtboxChar.TextChanged
         ' Keeps the character at index 1, the one typed after an existing one. Setting Text raises
         ' this handler again with one character, and that pass runs the preview.
-        If txtboxChar.Text.Length > 1 Then txtboxChar.Text = CChar(txtboxChar.Text(1))
+        If txtboxChar.Text.Length > 1 Then txtboxChar.Text = txtboxChar.Text(1)
 
         ' An empty box yields no delimiter, so no preview is attempted.
         If txtboxChar.Text.Length > 0 Then
@@ -339,7 +339,7 @@ Public Class OpenDataFileDlg
 
                     'get the data for this column (from nStartChar to nEndChar)
                     tData.Rows(nRow).Item(tData.Columns(nCol).ColumnName) = nrmUtils.TrimAndRemoveQuotes(strInputLine.Substring(nCharPos, nCharsPerCol))
-                    nCharPos += +nCharsPerCol
+                    nCharPos += nCharsPerCol
                 Next nCol
 
                 ' After Exit For, nCol is the first unfilled column, so nCol - 1 is the number
@@ -1054,10 +1054,10 @@ BadCast:
         ElseIf Me.rdoSpace.Checked Then
             Return " "
         ElseIf txtboxChar.Text.Length > 0 Then
-            Return CType(txtboxChar.Text(0), Char)
+            Return txtboxChar.Text(0)
         Else
             ' Chr(0) stands for no delimiter when Other is chosen with an empty box.
-            Return CChar(Chr(0))
+            Return Chr(0)
         End If
     End Function
 

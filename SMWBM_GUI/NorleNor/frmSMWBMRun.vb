@@ -115,7 +115,7 @@ Public Class frmSMWBMRun
 
             ' Only on multiples of 10 (0, 10, 20...) is the whole main window repainted; every
             ' other step repaints just the bar and the label.
-            If CDbl(number Mod 10) < 0.1 Then
+            If number Mod 10 < 0.1 Then
                 MainWin.Refresh()
             Else
                 Me.ProgressBar.Refresh()
