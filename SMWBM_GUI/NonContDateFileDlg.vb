@@ -156,7 +156,7 @@ Public Class NonContDateFileDlg
         'The quick way to read the main huge file
         '-------------------------------------------
         Dim nLine As Integer = 0
-        Dim arrLines() As String
+        Dim arrFields() As String
         Dim i As Integer
         Dim thisRow As DataRow
         Dim anError As DateDataError
@@ -204,19 +204,19 @@ Public Class NonContDateFileDlg
                         strLine = LineInput(nFileNo)
                     Next
                     'Separate into columns
-                    arrLines = strLine.Split(cDelimiter)
+                    arrFields = strLine.Split(cDelimiter)
 
                     ' Fields beyond the last ColN column are dropped. A short line fills only
                     ' the first columns.
-                    If arrLines.Length < (tData.Columns.Count - 2) Then
-                        nLenRequired = arrLines.Length 'if there are less than col15, still use regardless
+                    If arrFields.Length < (tData.Columns.Count - 2) Then
+                        nLenRequired = arrFields.Length 'if there are less than col15, still use regardless
                     Else
                         nLenRequired = tData.Columns.Count - 2 'leave out col.reason and col.lineNo
                     End If
 
                     ' Column i holds field i - 1, because column 0 is LineNo.
                     For i = 1 To nLenRequired
-                        thisRow.Item(tData.Columns.Item(i).ColumnName) = nrmUtils.TrimAndRemoveQuotes(arrLines(i - 1))
+                        thisRow.Item(tData.Columns.Item(i).ColumnName) = nrmUtils.TrimAndRemoveQuotes(arrFields(i - 1))
                     Next
                     'Set all of the other columns to empty strings
                     For i = i To tData.Columns.Count - 2
