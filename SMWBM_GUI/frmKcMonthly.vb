@@ -31,11 +31,11 @@ Public Class frmKcMonthly
 
 
     Private Sub dgvKcMonthly_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs) Handles dgvKcMonthly.CellValidating
-        Dim iVal As Single
+        Dim sngVal As Single
         Try
             ' Only the Kc column is checked. CSng throws on blank or non-numeric text, and
             ' cancelling keeps the user in the cell.
-            If e.ColumnIndex > 0 Then iVal = CSng(e.FormattedValue)
+            If e.ColumnIndex > 0 Then sngVal = CSng(e.FormattedValue)
         Catch ex As Exception
             MsgBox("Input value invalid!", MsgBoxStyle.Exclamation, "Error")
             e.Cancel = True
