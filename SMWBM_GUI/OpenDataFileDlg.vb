@@ -628,8 +628,8 @@ FileError:
         Dim dtCurrentDate As Date
         Dim strCurrentDate, strCurrentValue As String
         ' Stays 0 if no line after the first written one is dated the 1st.
-        Dim nEndOfFirstDay = 0
-        Dim nMissingYrStart = 0
+        Dim nMonthStartPos = 0
+        Dim nOldLength = 0
 
         'skip the first nStartLine
         If DataFile.nStartLine > 1 Then
@@ -679,10 +679,10 @@ FileError:
                 strCurrentDate = asData(nDateCol)
                 strCurrentValue = asData(nDataCol)
                 If CDate(strCurrentDate).Day = 1 Then
-                    ' The writer buffers, so it is flushed before Position is read; nEndOfFirstDay
+                    ' The writer buffers, so it is flushed before Position is read; nMonthStartPos
                     ' then holds the byte offset where this first-of-month line begins.
                     strm.Flush()
-                    nEndOfFirstDay = strm.BaseStream.Position
+                    nMonthStartPos = strm.BaseStream.Position
                 End If
                 strm.WriteLine(CDate(strCurrentDate).ToString("dd/MM/yyyy") & "," & strCurrentValue)
             Loop
@@ -732,7 +732,7 @@ FileError:
 
                 If CDate(strCurrentDate).Day = 1 Then
                     strm.Flush()
-                    nEndOfFirstDay = strm.BaseStream.Position
+                    nMonthStartPos = strm.BaseStream.Position
                 End If
                 strm.WriteLine(CDate(strCurrentDate).ToString("dd/MM/yyyy") & "," & strCurrentValue)
             End While
@@ -750,12 +750,12 @@ FileError:
             ' AutoFlush makes every Write reach the base stream at once, so the Length test below
             ' sees each space as it is written.
             strm.AutoFlush = True
-            nMissingYrStart = strm.BaseStream.Length
+            nOldLength = strm.BaseStream.Length
             ' Overwrites everything from the start of the last first-of-month line with spaces,
             ' blanking the incomplete final month; the loop ends one space past the old length.
             ' Example: offset 1200 and length 1500 give 301 spaces.
-            strm.BaseStream.Position = nEndOfFirstDay
-            Do Until strm.BaseStream.Length > nMissingYrStart
+            strm.BaseStream.Position = nMonthStartPos
+            Do Until strm.BaseStream.Length > nOldLength
                 strm.Write(" ")
             Loop
         End If
