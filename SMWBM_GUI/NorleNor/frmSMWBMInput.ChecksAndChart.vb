@@ -502,7 +502,7 @@ DataMissing:
 
     Private Sub btnMonthlyKc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMonthlyKc.Click
         ' ShowDialog blocks this form until the monthly editor closes.
-        Dim frmKcMonth As Object = New frmKcMonthly(MainDoc, MainWin)
+        Dim frmKcMonth As New frmKcMonthly(MainDoc, MainWin)
         frmKcMonth.ShowDialog()
     End Sub
 
