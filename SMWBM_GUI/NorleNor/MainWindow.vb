@@ -437,7 +437,7 @@ Public Class MainWindow
       ExitApp()
    End Sub
 
-   Private Sub ClosingMainAppHander(ByVal Sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+   Private Sub ClosingMainAppHandler(ByVal Sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
       ExitApp()
    End Sub
 
@@ -502,7 +502,7 @@ Public Class MainWindow
       RestoreDefaultFrmPos()
    End Sub
 
-   Private Sub MenuItemEdit_Click(ByVal sender As System.Object, _
+   Private Sub MenuEditCopy_Click(ByVal sender As System.Object, _
            ByVal e As System.EventArgs) Handles MenuEditCopy.Click
       docSMWBM.CopyToClipboard()
    End Sub
@@ -532,7 +532,7 @@ Public Class MainWindow
    ''' Handles Popup, so this runs each time the Output menu opens. It re-syncs the check mark from
    ''' the output options and enables the items only when docOutput exists.
    ''' </summary>
-   Private Sub MenuOutput_Click(ByVal sender As System.Object, _
+   Private Sub MenuOutput_Popup(ByVal sender As System.Object, _
            ByVal e As System.EventArgs) Handles MenuOutput.Popup
       Dim blnHasData As Boolean
       blnHasData = False

@@ -433,7 +433,7 @@ Public Class GuiOutputTests
                 objAnswers.MessageAnswers.Enqueue(DialogResult.Yes)
                 CType(Member(frmMain, "MenuFileExit"), MenuItem).PerformClick()
                 ' Application.Exit closes the main window, whose Closing comes back to the exit.
-                frmMain.GetType().GetMethod("ClosingMainAppHander", Flags).Invoke(frmMain, {frmMain, New System.ComponentModel.CancelEventArgs()})
+                frmMain.GetType().GetMethod("ClosingMainAppHandler", Flags).Invoke(frmMain, {frmMain, New System.ComponentModel.CancelEventArgs()})
 
                 Assert.Equal({"Project setting has been changed. Do you want to save the project file?"}, objAnswers.Messages)
                 Dim arrSaved() As String = File.ReadAllLines(doc.strProjFileName)
