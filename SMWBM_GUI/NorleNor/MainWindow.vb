@@ -9,12 +9,6 @@ Imports System.Drawing.Printing
 Imports System.Reflection
 Imports SMWBM_GUI.NorleNor.docSMWBMMain.FormType
 
-Imports StructuresNETv3
-Imports nrmConstants
-Imports nrmConversionUtilities
-Imports nrmExcelFunctions
-Imports nrmToolbar
-
 Imports CodeProject.toolbar
 
 #End Region 'Imports

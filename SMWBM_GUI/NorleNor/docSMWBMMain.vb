@@ -1,4 +1,3 @@
-Imports ToolBarDock
 Imports System.IO
 Imports System.Math
 Imports SMWBM.Common
