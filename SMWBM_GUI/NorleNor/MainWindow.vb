@@ -185,8 +185,7 @@ Public Class MainWindow
          Dim key As Microsoft.Win32.RegistryKey = _
            .CreateSubKey("Software\\Classes", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree)
 
-         ' Declared as Object, hence the CType to String when creating the subkeys.
-         Dim strExtension, strFileTypeKey, strFileTypeName As Object
+         Dim strExtension, strFileTypeKey, strFileTypeName As String
 
          strExtension = ".wbmi"
          strFileTypeKey = "SmwbmZenvirixProject"
@@ -198,12 +197,12 @@ Public Class MainWindow
          ' pick up the new association.
          Try
             'create key for the project file extension
-            key.CreateSubKey(CType(strExtension, String)) _
+            key.CreateSubKey(strExtension) _
               .SetValue("", strFileTypeKey) 'and set sub-key's default value to the file type key
 
             'create the file type key
             Dim FileTypeKey As Microsoft.Win32.RegistryKey = _
-              key.CreateSubKey(CType(strFileTypeKey, String))
+              key.CreateSubKey(strFileTypeKey)
 
             'set FileTypeKey's default value to the file type name
             FileTypeKey.SetValue("", strFileTypeName)
