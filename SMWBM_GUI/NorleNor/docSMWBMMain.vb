@@ -276,14 +276,12 @@ Public Class docSMWBMMain
             frmRun.FinishRun(False)
             Exit Sub
 RunError:
-            If True Then
-                frmRun.UpdateStatusLabel("Run Failed!!")
+            frmRun.UpdateStatusLabel("Run Failed!!")
 
-                Msg = _
-                    "Check your start/end dates, run parameters and that all input/output files are closed, and retry." & _
-                    vbCr & vbCr & "ERROR# " & Str(Err.Number) & ".   " & Err.Description
-                MsgBox(Msg, , "SMWBM Run Error")
-            End If
+            Msg = _
+                "Check your start/end dates, run parameters and that all input/output files are closed, and retry." & _
+                vbCr & vbCr & "ERROR# " & Str(Err.Number) & ".   " & Err.Description
+            MsgBox(Msg, , "SMWBM Run Error")
         End If
 
     End Sub
@@ -335,14 +333,12 @@ RunError:
             frmRun.FinishRun(False)
             Exit Sub
 RunError:
-            If True Then
-                frmRun.UpdateStatusLabel("Run Failed!!")
+            frmRun.UpdateStatusLabel("Run Failed!!")
 
-                Msg = _
-                    "Check your start/end dates, run parameters and that all input/output files are closed, and retry." & _
-                    vbCr & vbCr & "ERROR# " & Str(Err.Number) & ".   " & Err.Description
-                MsgBox(Msg, , "SMWBM Run Error")
-            End If
+            Msg = _
+                "Check your start/end dates, run parameters and that all input/output files are closed, and retry." & _
+                vbCr & vbCr & "ERROR# " & Str(Err.Number) & ".   " & Err.Description
+            MsgBox(Msg, , "SMWBM Run Error")
         End If
 
     End Sub
@@ -440,23 +436,19 @@ RunError:
 
 RunError:
             'General run error - cut-and-pasted from SMWBM. Some code not relevant but included anyway
-            If True Then
-                frmRun.UpdateStatusLabel("Run Failed!!")
-                Msg = _
-                "Unexpected SMWBM_IM Error: Check your start/end dates, run parameters and that all input/output files are closed, and retry." & _
-                vbCr & vbCr & "ERROR# " & Str(Err.Number) & ".   " & Err.Description
-                MsgBox(Msg, , "SMWBM_IM Run Error")
-            End If
+            frmRun.UpdateStatusLabel("Run Failed!!")
+            Msg = _
+            "Unexpected SMWBM_IM Error: Check your start/end dates, run parameters and that all input/output files are closed, and retry." & _
+            vbCr & vbCr & "ERROR# " & Str(Err.Number) & ".   " & Err.Description
+            MsgBox(Msg, , "SMWBM_IM Run Error")
             ' Exit Sub keeps RunError from running on into runIMError.
             Exit Sub
 
 runIMError:
             'IM parameters bad
-            If True Then
-                frmRun.UpdateStatusLabel("Run Failed!!")
-                Msg = "Unexpected SMWBM Irrigation Module error: Check all Irrigation Module parameters have been entered and are valid and retry."
-                MsgBox(Msg, , "SMWBM Irrigation Module Run Error")
-            End If
+            frmRun.UpdateStatusLabel("Run Failed!!")
+            Msg = "Unexpected SMWBM Irrigation Module error: Check all Irrigation Module parameters have been entered and are valid and retry."
+            MsgBox(Msg, , "SMWBM Irrigation Module Run Error")
         End If
 
     End Sub
@@ -587,23 +579,19 @@ runIMError:
 
 RunError:
             'General run error - cut-and-pasted from SMWBM. Some code not relevant but included anyway
-            If True Then
-                frmRun.UpdateStatusLabel("Run Failed!!")
+            frmRun.UpdateStatusLabel("Run Failed!!")
 
-                Msg = _
-                "Unexpected SMWBM_IM Error: Check your start/end dates, run parameters and that all input/output files are closed, and retry." & _
-                vbCr & vbCr & "ERROR# " & Str(Err.Number) & ".   " & Err.Description
-                MsgBox(Msg, , "SMWBM_IM Run Error")
-            End If
+            Msg = _
+            "Unexpected SMWBM_IM Error: Check your start/end dates, run parameters and that all input/output files are closed, and retry." & _
+            vbCr & vbCr & "ERROR# " & Str(Err.Number) & ".   " & Err.Description
+            MsgBox(Msg, , "SMWBM_IM Run Error")
             Exit Sub
 
 runIMError:
             'IM parameters bad
-            If True Then
-                frmRun.UpdateStatusLabel("Run Failed!!")
-                Msg = "Unexpected SMWBM Irrigation Module error: Check all Irrigation Module parameters have been entered and are valid and retry."
-                MsgBox(Msg, , "SMWBM Irrigation Module Run Error")
-            End If
+            frmRun.UpdateStatusLabel("Run Failed!!")
+            Msg = "Unexpected SMWBM Irrigation Module error: Check all Irrigation Module parameters have been entered and are valid and retry."
+            MsgBox(Msg, , "SMWBM Irrigation Module Run Error")
         End If
 
     End Sub
