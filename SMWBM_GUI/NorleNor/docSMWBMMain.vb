@@ -841,12 +841,12 @@ CheckError:
 
     'Tries to load a different project and all associated data for it
     Public Sub ProjLoad(ByVal strFileName As String)
-        Dim strProjFileNoExt As String
+        Dim strProjFileNoPath As String
 
         strProjFileName = strFileName
         ' Keeps the file name after the last directory separator, extension included. For example,
         ' "C:\p\a.wbmi" gives "a.wbmi" for the window title.
-        strProjFileNoExt = Right(strFileName, Len(strFileName) - InStrRev(strFileName, IO.Path.DirectorySeparatorChar))
+        strProjFileNoPath = Right(strFileName, Len(strFileName) - InStrRev(strFileName, IO.Path.DirectorySeparatorChar))
 
         'Now get project details and set up GUI environment
         If Not Me.GetParasFromFile(Me.strProjFileName) Then
@@ -855,7 +855,7 @@ CheckError:
         Else
             'Save project details to registry
             Me.SaveProjFileRegistry()
-            Me.MainWin.Text = strGUIVersion & strProjFileNoExt
+            Me.MainWin.Text = strGUIVersion & strProjFileNoPath
 
         End If
 
@@ -1344,9 +1344,9 @@ PrjFileError:
             ' Reset current Project file name
             strProjFileName = objFileOptDlg.FileName
             'Reset GUI Title to show Project file name
-            Dim strProjFileNoExt As String
-            strProjFileNoExt = Right(strProjFileName, Len(strProjFileName) - InStrRev(strProjFileName, IO.Path.DirectorySeparatorChar))
-            Me.MainWin.Text = strGUIVersion & strProjFileNoExt
+            Dim strProjFileNoPath As String
+            strProjFileNoPath = Right(strProjFileName, Len(strProjFileName) - InStrRev(strProjFileName, IO.Path.DirectorySeparatorChar))
+            Me.MainWin.Text = strGUIVersion & strProjFileNoPath
             ' The user has just chosen a file, so the save goes ahead without asking again.
             bNeedPrompt = False
         End If
@@ -1487,7 +1487,7 @@ PrjFileError:
         End If
 
         If bDataChanged Then
-            Dim result As Object = True
+            Dim result As Boolean = True
             If bNeedPrompt Then result = MessageBox.Show("Project setting has been changed. Do you want to save the project file?", "Save", MessageBoxButtons.YesNo) = DialogResult.Yes
             If Not bNeedPrompt Or (result = True) Then
                 ' FileMode.Create truncates an existing file. FileShare.None keeps other readers
@@ -1514,14 +1514,13 @@ PrjFileError:
 
     'Shows the About Form
     Public Sub AboutHelp(ByRef strAbout As String, ByRef strGUIVer As String, ByRef strTitle As String)
-        ' This local hides the strGUIVersion field and holds the model version from
-        ' SMWBM.GetVersion.
-        Dim strGUIVersion As String = Me.SMWBM.GetVersion()
+        ' The model version from SMWBM.GetVersion.
+        Dim strSMWBMVersion As String = Me.SMWBM.GetVersion()
         Dim strIMVersion As String = Me.SMWBM_IM.GetVersion()
 
         MsgBox(strAbout & vbNewLine & vbNewLine & _
 	           "  GUI Version:" & vbTab & vbTab & strGUIVer & vbNewLine & vbNewLine & _
-	           "  SMWBM Version:" & vbTab & vbTab & strGUIVersion & vbNewLine & vbNewLine & _
+	           "  SMWBM Version:" & vbTab & vbTab & strSMWBMVersion & vbNewLine & vbNewLine & _
 	           "  Irrigation Module Version:" & vbTab & strIMVersion, , strTitle)
     End Sub
 
