@@ -25,7 +25,7 @@ Namespace NorleNor
 
         Public Sub Clear()
             ' -1 marks MALF as not calculated. CalcMALF also writes -1 when its inputs disagree.
-            sngMALF = CType(-1, Single)
+            sngMALF = -1
             nYearsOfData = 0
             ' Earliest starts at 366 and latest at 0, the opposite ends of the day-of-year range,
             ' so no day counts as recorded yet.
@@ -38,16 +38,16 @@ Namespace NorleNor
             If nYearsOfData < 1 Or (Not arrMALFList.Count = nYearsOfData) Then
                 MsgBox("There was an error calculating the MALF statistic.  Please try again", _
                        MsgBoxStyle.Exclamation, "MALF Calculation Failed")
-                sngMALF = CType(-1, Single)
+                sngMALF = -1
             Else
                 Dim sngTotalMALF As Single
-                sngTotalMALF = CType(0, Single)
+                sngTotalMALF = 0
                 Dim sngSingleMALF As Single
                 For Each sngSingleMALF In arrMALFList
                     sngTotalMALF += sngSingleMALF
                 Next
                 ' Plain mean over the years. For example, 2, 4 and 6 over 3 years give 4.
-                sngMALF = CType(sngTotalMALF / nYearsOfData, Single)
+                sngMALF = sngTotalMALF / nYearsOfData
             End If
         End Sub
 
@@ -55,7 +55,7 @@ Namespace NorleNor
             If nYearsOfData < 1 Or (Not arrMALFList.Count = nYearsOfData) Then
                 MsgBox("There was an error calculating the Q5 statistic.  Please try again", _
                        MsgBoxStyle.Exclamation, "Q5 Calculation Failed")
-                CalcQ5 = CType(-1, Single)
+                CalcQ5 = -1
             Else
                 Dim arrSortedArray As New ArrayList
                 ' Sorting a clone leaves arrMALFList in its original order.
@@ -66,19 +66,19 @@ Namespace NorleNor
                 ' 1.4, so the result is element 1 plus 0.4 of the step to element 2. 6 years give
                 ' exactly 1.0, so element 1 is used as is.
                 sngValueToFind = CType(((nYearsOfData - 1) * 0.2), Single)
-                Dim sngIntPart As Integer
+                Dim nIntPart As Integer
                 Dim sngFracPart As Single
-                sngFracPart = CType(nrmUtils.mthDivRevSng(sngValueToFind, 1, sngIntPart), Single)
+                sngFracPart = nrmUtils.mthDivRevSng(sngValueToFind, 1, nIntPart)
                 If sngFracPart = 0 Then
-                    CalcQ5 = CType(arrSortedArray(sngIntPart), Single)
+                    CalcQ5 = CType(arrSortedArray(nIntPart), Single)
                 Else
                     Dim sngUpperValue As Single
                     Dim sngLowerValue As Single
                     ' A nonzero fraction means the position is below nYearsOfData - 1, so index +
                     ' 1 stays within the list.
-                    sngUpperValue = CType(arrSortedArray(sngIntPart + 1), Single)
-                    sngLowerValue = CType(arrSortedArray(sngIntPart), Single)
-                    CalcQ5 = CType(sngLowerValue + ((sngUpperValue - sngLowerValue) * sngFracPart), Single)
+                    sngUpperValue = CType(arrSortedArray(nIntPart + 1), Single)
+                    sngLowerValue = CType(arrSortedArray(nIntPart), Single)
+                    CalcQ5 = sngLowerValue + ((sngUpperValue - sngLowerValue) * sngFracPart)
                 End If
             End If
         End Function
@@ -102,9 +102,9 @@ Namespace NorleNor
         End Sub
 
         Public Sub Clear()
-            sngFRE3 = CType(-1, Single)
+            sngFRE3 = -1
             nYearsOfData = 0
-            sngThreshold = CType(0.0F, Single)
+            sngThreshold = 0.0F
             nEarliestFloodOfYear = 366
             nLatestFloodOfYear = 0
             arrFRE3List.Clear()
@@ -114,16 +114,16 @@ Namespace NorleNor
             If nYearsOfData < 1 Or (Not arrFRE3List.Count = nYearsOfData) Then
                 MsgBox("There was an error calculating the FRE3 statistic.  Please try again", _
                        MsgBoxStyle.Exclamation, "FRE3 Calculation Failed")
-                sngFRE3 = CType(-1, Single)
+                sngFRE3 = -1
             Else
                 Dim sngTotalFRE3 As Single
-                sngTotalFRE3 = CType(0, Single)
+                sngTotalFRE3 = 0
                 Dim sngSingleFRE3 As Single
                 For Each sngSingleFRE3 In arrFRE3List
                     sngTotalFRE3 += sngSingleFRE3
                 Next
                 ' Mean over the years, as in CalcMALF. -1 marks a failed calculation.
-                sngFRE3 = CType(sngTotalFRE3 / nYearsOfData, Single)
+                sngFRE3 = sngTotalFRE3 / nYearsOfData
             End If
         End Sub
 
