@@ -695,22 +695,22 @@ ProcessError:
     ''' deviation. Returns an empty string unless the record is too short.
     ''' </summary>
     Function CalcStats(ByRef arrSortedTimeSeriesData As ArrayList, ByVal bCalcStats As Boolean, ByRef sDataPeriod As clsOutputOptions.DataPeriod) As String
-        Dim i, nDaysUpToFirstDayOfAfter30June, nDaysUpToLastDayOfPrior1July As Integer
+        Dim i, nDaysBefore1July, nDaysAfter30June As Integer
         Dim nTSoffset, nTSoffset2 As Integer
         Dim strErrMsg As String = ""
         Dim sngPartialSum, sngMinFlow, sngKeyFlow As Single
-        Dim bFoundFloodStart, bNoLeftFloodDetected As Boolean
-        Dim nFloodCount, nQoverMAR As Integer
-        Dim datePosixStart, datePosixEnd, dateFirstYearStart, dateLastYearEnd As Date
+        Dim bFoundFloodStart, bMALFPartYear As Boolean
+        Dim nFloodCount, nMinFlowDayOfYear As Integer
+        Dim dateStatsStart, dateStatsEnd, dateFirstYearStart, dateLastYearEnd As Date
 
         ' The overlap period replaces the full record only when overlap was requested and
         ' GetStatsAndFlowDuration found one.
         If sDataPeriod.bOverlapDataOnly And Not sDataPeriod.bNoDataOverlap Then
-            datePosixStart = sDataPeriod.dtStart
-            datePosixEnd = sDataPeriod.dtEnd
+            dateStatsStart = sDataPeriod.dtStart
+            dateStatsEnd = sDataPeriod.dtEnd
         Else
-            datePosixStart = dateStart
-            datePosixEnd = dateEnd
+            dateStatsStart = dateStart
+            dateStatsEnd = dateEnd
         End If
 
         ' With bCalcStats off, MALF, FRE3, Q5, mean and standard deviation stay as Initialise left
@@ -719,7 +719,7 @@ ProcessError:
 
         ' Needs at least two calendar years from start to end. Example: a start of 1 March 2000
         ' needs an end on or after 1 March 2002.
-        If datePosixEnd < datePosixStart.AddYears(2) Then
+        If dateStatsEnd < dateStatsStart.AddYears(2) Then
             'record is not long enough to calculate statistics
             strErrMsg = "STATS NOT CALCULATED!" & vbNewLine & _
             "This results file does not cover a long enough period of flow data.  " & _
@@ -730,55 +730,55 @@ ProcessError:
         'calculate statistics
 
         'determine first and final full year calculated statistics e.g. postDate 01/01/2002 will mean 1st full year is exclusively 1st July to 30th June 2002-3.
-        If datePosixStart.Month > 6 Then
-            dateFirstYearStart = New Date(datePosixStart.Year + 1, 7, 1)
+        If dateStatsStart.Month > 6 Then
+            dateFirstYearStart = New Date(dateStatsStart.Year + 1, 7, 1)
         Else
-            dateFirstYearStart = New Date(datePosixStart.Year, 7, 1)
+            dateFirstYearStart = New Date(dateStatsStart.Year, 7, 1)
         End If
         MALF.dtStart = dateFirstYearStart
         FRE3.dtStart = dateFirstYearStart
         ' Example: data ending 15 May 2005 makes the last full water year end on 30 June 2004.
-        If datePosixEnd.Month < 7 Then
-            dateLastYearEnd = New Date(datePosixEnd.Year - 1, 6, 30)
+        If dateStatsEnd.Month < 7 Then
+            dateLastYearEnd = New Date(dateStatsEnd.Year - 1, 6, 30)
         Else
-            dateLastYearEnd = New Date(datePosixEnd.Year, 6, 30)
+            dateLastYearEnd = New Date(dateStatsEnd.Year, 6, 30)
         End If
         MALF.dtEnd = dateLastYearEnd
         FRE3.dtEnd = dateLastYearEnd
 
         'Need enough data prior to first whole year to calculate 1st 7day minimum
         'post first whole year will not need extending as in the case of less data all the rest is covered.
-        nDaysUpToFirstDayOfAfter30June = MALF.dtStart.Subtract(dateStart).Days
+        nDaysBefore1July = MALF.dtStart.Subtract(dateStart).Days
 
         ' Fewer than 4 days before 1 July leaves no room for the window's 4 leading entries, so
         ' entries are inserted at the front. Example: 1 day before 1 July inserts 3. nTSoffset is
         ' still zero here, so the padding is twice entry 0.
-        If nDaysUpToFirstDayOfAfter30June < 4 Then
+        If nDaysBefore1July < 4 Then
             'need extra leading pre-whole year start data to how min. 7-day average
             sngKeyFlow = arrTimeSeriesData(nTSoffset)
-            For i = (nDaysUpToFirstDayOfAfter30June + 1) To 4
+            For i = (nDaysBefore1July + 1) To 4
                 arrTimeSeriesData.Insert(0, sngKeyFlow * 2.0!)
             Next i
         End If
 
         'need enough data beyond last whole year to find one last "F" and latest occur "M7      note 3 follows 4"
-        nDaysUpToLastDayOfPrior1July = datePosixEnd.Subtract(MALF.dtEnd).Days
+        nDaysAfter30June = dateStatsEnd.Subtract(MALF.dtEnd).Days
         ' Fewer than 3 days after 30 June leaves no room for the window's 3 trailing entries, so
         ' entries are appended. They are taken from entry 0, which may already be a padding value.
-        If nDaysUpToLastDayOfPrior1July < 3 Then
+        If nDaysAfter30June < 3 Then
             'need extra post-whole year end data to calc min. 3-day average
             sngKeyFlow = arrTimeSeriesData(nTSoffset)
-            For i = (nDaysUpToLastDayOfPrior1July + 1) To 3
+            For i = (nDaysAfter30June + 1) To 3
                 arrTimeSeriesData.Insert(arrTimeSeriesData.Count, sngKeyFlow * 2.0!)
             Next i
         End If
 
         ' Either way nTSoffset is the index of 1 July of the first water year. With padding, nDays
         ' present plus (4 - nDays) inserted gives 4.
-        If nDaysUpToFirstDayOfAfter30June < 4 Then
+        If nDaysBefore1July < 4 Then
             nTSoffset = 4
         Else
-            nTSoffset = nDaysUpToFirstDayOfAfter30June
+            nTSoffset = nDaysBefore1July
         End If
 
         'move through 7 day blocks  (i.e. whilst 5th day of 7 day block is less than ts date of first of year y + i = 4 year
@@ -793,7 +793,7 @@ ProcessError:
 
 
         Dim j As Integer
-        Dim d As TimeSpan
+        Dim tsYearLength As TimeSpan
         j = 0
         Do While dateFirstYearStart.AddYears(j) < dateLastYearEnd
             'continue to extract min of '2 to the left of year y' until '3 days from year y + total number of years'
@@ -804,18 +804,18 @@ ProcessError:
             ' 1 July counts as a new event in the new year.
             nFloodCount = 0
             ' Length of water year j: 366 when it contains 29 February, otherwise 365.
-            d = MALF.dtStart.AddYears(j + 1).Subtract(MALF.dtStart.AddYears(j))
+            tsYearLength = MALF.dtStart.AddYears(j + 1).Subtract(MALF.dtStart.AddYears(j))
 
-            For i = 1 To d.Days
+            For i = 1 To tsYearLength.Days
 
                 'calc min
                 sngPartialSum += arrTimeSeriesData(nTSoffset + 3) - arrTimeSeriesData(nTSoffset - 4)
 
                 If sngPartialSum < sngMinFlow Then
                     sngMinFlow = sngPartialSum
-                    ' nQoverMAR is the 1-based day of water year of the lowest window. It feeds
+                    ' nMinFlowDayOfYear is the 1-based day of water year of the lowest window. It feeds
                     ' the earliest and latest occurrence range used by the partial-year tests.
-                    nQoverMAR = i
+                    nMinFlowDayOfYear = i
                 End If
 
                 'count number of times flow > 3 * median flow
@@ -851,8 +851,8 @@ ProcessError:
             MALF.arrMALFList.Insert(j, sngMinFlow / 7.0!)
             FRE3.arrFRE3List.Insert(j, nFloodCount)
 
-            If nQoverMAR < MALF.nEarliestOccurenceOfYear Then MALF.nEarliestOccurenceOfYear = nQoverMAR
-            If nQoverMAR > MALF.nLatestOccurenceOfYear Then MALF.nLatestOccurenceOfYear = nQoverMAR
+            If nMinFlowDayOfYear < MALF.nEarliestOccurenceOfYear Then MALF.nEarliestOccurenceOfYear = nMinFlowDayOfYear
+            If nMinFlowDayOfYear > MALF.nLatestOccurenceOfYear Then MALF.nLatestOccurenceOfYear = nMinFlowDayOfYear
 
             j += 1
         Loop
@@ -862,23 +862,23 @@ ProcessError:
 
         'check whether input data ends extra short of ending in 1 day short of extra 7 days
         Dim sngPrelimPartialSum As Single = sngPartialSum
-        Dim bNoRightFloodDetected As Boolean
+        Dim bFRE3PartYear As Boolean
         Dim nPartYearOffset As Integer
-        bNoLeftFloodDetected = False
-        bNoRightFloodDetected = False
+        bMALFPartYear = False
+        bFRE3PartYear = False
 
-        d = dateFirstYearStart.Subtract(dateFirstYearStart.AddYears(-1))
+        tsYearLength = dateFirstYearStart.Subtract(dateFirstYearStart.AddYears(-1))
         ' The leading partial year is added for MALF when the days it lacks at the start of its
         ' water year are no more than the earliest day of year on which a full-year minimum fell.
         ' Example: a 365-day year with 200 days present lacks 165, so an earliest minimum on day
         ' 170 qualifies it.
-        If (d.Days - nDaysUpToFirstDayOfAfter30June) <= MALF.nEarliestOccurenceOfYear Then
+        If (tsYearLength.Days - nDaysBefore1July) <= MALF.nEarliestOccurenceOfYear Then
             'can still fit a year that is not 1st full year
-            bNoLeftFloodDetected = True
+            bMALFPartYear = True
 
             MALF.nYearsOfData += 1
             'MALF search for extra incomplete years beyond first complete year
-            MALF.dtStart = datePosixStart
+            MALF.dtStart = dateStatsStart
             sngMinFlow = Single.MaxValue
             sngPartialSum = 0.0
             For i = 0 To 6
@@ -888,27 +888,27 @@ ProcessError:
 
         'determine if can at least fit 2 complete years of data past current last full year i.e. include 3-day minimum for one
         'of the preceeding years.
-        If (d.Days - nDaysUpToFirstDayOfAfter30June + 4) <= FRE3.nEarliestFloodOfYear Then
+        If (tsYearLength.Days - nDaysBefore1July + 4) <= FRE3.nEarliestFloodOfYear Then
             'can still fit a year that is not 1st full year
-            bNoRightFloodDetected = True
+            bFRE3PartYear = True
 
             FRE3.nYearsOfData += 1
-            FRE3.dtStart = datePosixStart.AddDays(4)
+            FRE3.dtStart = dateStatsStart.AddDays(4)
             bFoundFloodStart = False
             nFloodCount = 0
         End If
 
         ' Converts an index in the leading part to its day of water year. Example: 365 - 200 =
         ' 165, so index 4 is day 169.
-        nPartYearOffset = d.Days - nDaysUpToFirstDayOfAfter30June
+        nPartYearOffset = tsYearLength.Days - nDaysBefore1July
 
         '*************************************************************************************************
 
         'drop lowest, count events, for first complete year if possible and need (non-whole) year
-        If (bNoLeftFloodDetected Or bNoRightFloodDetected) Then
+        If (bMALFPartYear Or bFRE3PartYear) Then
             ' Starting at 4 keeps i - 4 inside the list. The loop runs up to the day before 1 July
             ' of the first full year.
-            For i = 4 To nDaysUpToFirstDayOfAfter30June - 1
+            For i = 4 To nDaysBefore1July - 1
                 'for first year with full years only
 
                 'calc min
@@ -917,7 +917,7 @@ ProcessError:
                 'calc earliest low flow occurence
                 If sngPartialSum < sngMinFlow Then
                     sngMinFlow = sngPartialSum
-                    nQoverMAR = i + nPartYearOffset
+                    nMinFlowDayOfYear = i + nPartYearOffset
                     If i + nPartYearOffset > MALF.nLatestOccurenceOfYear Then
                         MALF.nLatestOccurenceOfYear = i + nPartYearOffset
                     End If
@@ -942,32 +942,32 @@ ProcessError:
                 End If
             Next i
 
-            If bNoLeftFloodDetected Then
+            If bMALFPartYear Then
                 'incomplete first year; earliest low flow year
                 MALF.arrMALFList.Insert(0, sngMinFlow / 7.0!)
-                If (nQoverMAR > MALF.nLatestOccurenceOfYear) Then MALF.nLatestOccurenceOfYear = nQoverMAR
+                If (nMinFlowDayOfYear > MALF.nLatestOccurenceOfYear) Then MALF.nLatestOccurenceOfYear = nMinFlowDayOfYear
             End If
-            If bNoRightFloodDetected Then
+            If bFRE3PartYear Then
                 'incomplete first F; earliest F year
                 FRE3.arrFRE3List.Insert(0, nFloodCount)
             End If
         End If
 
-        bNoLeftFloodDetected = False
-        bNoRightFloodDetected = False
+        bMALFPartYear = False
+        bFRE3PartYear = False
 
-        d = dateLastYearEnd.AddYears(1).Subtract(dateLastYearEnd)
+        tsYearLength = dateLastYearEnd.AddYears(1).Subtract(dateLastYearEnd)
         ' The trailing partial year is added for MALF when the days recorded after 30 June reach
         ' the latest day of year on which a minimum fell. Example: data to 15 November gives 138
         ' days, so a latest minimum on day 120 qualifies it.
-        If nDaysUpToLastDayOfPrior1July >= MALF.nLatestOccurenceOfYear Then
+        If nDaysAfter30June >= MALF.nLatestOccurenceOfYear Then
             'can still fit another year that will count in the calculations i.e. can include next year of data 30 June - 1 July
             'so if don't have a complete last year of data select the last complete year of data
-            bNoLeftFloodDetected = True
+            bMALFPartYear = True
             'MALF pre-whole year survey
             MALF.nYearsOfData += 1
 
-            MALF.dtEnd = datePosixEnd
+            MALF.dtEnd = dateStatsEnd
             sngMinFlow = Single.MaxValue
             ' Restores the window as it stood after the last full year, so the trailing pass
             ' continues from nTSoffset without reseeding.
@@ -976,12 +976,12 @@ ProcessError:
 
         'determine if can at least fit 2 complete years of data past current last full year i.e. include 3-day min for previous
         'year not beyond the last full year!
-        If (nDaysUpToLastDayOfPrior1July - 3) > FRE3.nLatestFloodOfYear Then
+        If (nDaysAfter30June - 3) > FRE3.nLatestFloodOfYear Then
             'can still fit a year that is not 1st full year
-            bNoRightFloodDetected = True
+            bFRE3PartYear = True
 
             FRE3.nYearsOfData += 1
-            FRE3.dtEnd = datePosixEnd.AddDays(-3)
+            FRE3.dtEnd = dateStatsEnd.AddDays(-3)
             bFoundFloodStart = False
             nFloodCount = 0
         End If
@@ -989,9 +989,9 @@ ProcessError:
         '*************************************************************************************************
         'drop lowest, count events, post first year (whole year) season for Q5, MALF and F5 if can
 
-        If bNoLeftFloodDetected Or bNoRightFloodDetected Then
+        If bMALFPartYear Or bFRE3PartYear Then
 
-            For i = nTSoffset To nTSoffset + nDaysUpToLastDayOfPrior1July - 4
+            For i = nTSoffset To nTSoffset + nDaysAfter30June - 4
                 sngPartialSum += arrTimeSeriesData(i + 3) - arrTimeSeriesData(i - 4)
 
                 'calc earliest low flow occurence
@@ -1015,8 +1015,8 @@ ProcessError:
                 End If
             Next i
 
-            If bNoLeftFloodDetected Then MALF.arrMALFList.Add(sngMinFlow / 7)
-            If bNoRightFloodDetected Then FRE3.arrFRE3List.Add(nFloodCount)
+            If bMALFPartYear Then MALF.arrMALFList.Add(sngMinFlow / 7)
+            If bFRE3PartYear Then FRE3.arrFRE3List.Add(nFloodCount)
 
         End If
 
@@ -1025,15 +1025,15 @@ ProcessError:
 
         'reset time-series persists data to proper start and finish dates for Q5 and BSF calc.
         'can remove start data added
-        If (nDaysUpToFirstDayOfAfter30June < 4) Then
-            For i = nDaysUpToFirstDayOfAfter30June + 1 To 4
+        If (nDaysBefore1July < 4) Then
+            For i = nDaysBefore1July + 1 To 4
                 arrTimeSeriesData.RemoveAt(0)
             Next i
         End If
 
         'can remove end data added
-        If nDaysUpToLastDayOfPrior1July < 3 Then
-            For i = nDaysUpToLastDayOfPrior1July + 1 To 3
+        If nDaysAfter30June < 3 Then
+            For i = nDaysAfter30June + 1 To 3
                 arrTimeSeriesData.RemoveAt(arrTimeSeriesData.Count - 1)
             Next i
         End If
