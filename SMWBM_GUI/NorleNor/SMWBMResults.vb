@@ -145,13 +145,13 @@ Public Class SMWBMResults
     Function readSMWBMCSV(ByRef strFile As String) As Boolean
         Dim nColumnCount As Integer
         Dim strErrMsg As String
-        Dim bReturnFalse As Boolean
+        Dim bShowErrNumber As Boolean
 
         Dim objFile As Integer = FileSystem.FreeFile()
 
         Dim strData As String
         Dim arrData() As String = Nothing
-        Dim sngTotalFlowInCMStep, sngFlowInCMStep, sngDT As Single
+        Dim sngTotalFlowInCMStep, sngFlowInCMStep, sngSoilMoist As Single
         Dim strMethod As String
         Dim i As Integer
         Dim nDate As Integer
@@ -260,7 +260,7 @@ Public Class SMWBMResults
             'cast 1st line data
             sngTotalFlowInCMStep = nrmUtils.TrimAndRemoveQuotes(arrData(nInfiltrationToGW))
             sngFlowInCMStep = nrmUtils.TrimAndRemoveQuotes(arrData(nGWFlow))
-            sngDT = nrmUtils.TrimAndRemoveQuotes(arrData(nNewSoilMoist))
+            sngSoilMoist = nrmUtils.TrimAndRemoveQuotes(arrData(nNewSoilMoist))
 
             arrTimeSeriesData.Add(sngTotalFlowInCMStep + sngFlowInCMStep)
             arrTimeSeriesDates.Add(CDate(arrData(nDate)))
@@ -272,9 +272,9 @@ Public Class SMWBMResults
             If nZenvirixOffset <> 0 Then
                 arrIrrigationDailyData.Add(CSng(nrmUtils.TrimAndRemoveQuotes(arrData(nIrrigationData))))
                 arrTimeSeriesSMC.Add(CSng(nrmUtils.TrimAndRemoveQuotes(arrData(nNewIrrigationStorage))))
-                arrTimeSeriesSMCZenvirix.Add(sngDT)
+                arrTimeSeriesSMCZenvirix.Add(sngSoilMoist)
             Else
-                arrTimeSeriesSMC.Add(sngDT)
+                arrTimeSeriesSMC.Add(sngSoilMoist)
             End If
 
             ' The first row assigns rather than adds, replacing the -1 rain. Storages hold their
@@ -298,7 +298,7 @@ Public Class SMWBMResults
                 arrData = strData.Split(",")
                 sngTotalFlowInCMStep = nrmUtils.TrimAndRemoveQuotes(arrData(nInfiltrationToGW))
                 sngFlowInCMStep = nrmUtils.TrimAndRemoveQuotes(arrData(nGWFlow))
-                sngDT = nrmUtils.TrimAndRemoveQuotes(arrData(nNewSoilMoist))
+                sngSoilMoist = nrmUtils.TrimAndRemoveQuotes(arrData(nNewSoilMoist))
 
                 arrTimeSeriesData.Add(sngTotalFlowInCMStep + sngFlowInCMStep)
 
@@ -309,9 +309,9 @@ Public Class SMWBMResults
                 If nZenvirixOffset <> 0 Then
                     arrIrrigationDailyData.Add(CSng(nrmUtils.TrimAndRemoveQuotes(arrData(nIrrigationData))))
                     arrTimeSeriesSMC.Add(CSng(nrmUtils.TrimAndRemoveQuotes(arrData(nNewIrrigationStorage))))
-                    arrTimeSeriesSMCZenvirix.Add(sngDT)
+                    arrTimeSeriesSMCZenvirix.Add(sngSoilMoist)
                 Else
-                    arrTimeSeriesSMC.Add(sngDT)
+                    arrTimeSeriesSMC.Add(sngSoilMoist)
                 End If
 
                 WB.sngTotRain += nrmUtils.TrimAndRemoveQuotes(arrData(nRainData))
@@ -356,21 +356,21 @@ Public Class SMWBMResults
         Return True
 
 ProcessError:
-        bReturnFalse = True
+        bShowErrNumber = True
 
         Select Case Err.Number
             Case 62 'Input past end of file
                 strErrMsg = "The results data file may be corrupt or empty.  Re-run the SMWBM Irrigation model before attempting to re-create the output results."
                 ' Only this case leaves the error number and description out of the message; False
                 ' is still returned.
-                bReturnFalse = False
+                bShowErrNumber = False
             Case 75 'File in use
                 strErrMsg = "Close the file in use and retry."
             Case Else 'Unexpected error
                 strErrMsg = "This error was unexpected, so unless there is an obvious solution, you are advised to restart the application" & strErrMsg
         End Select
 
-        If bReturnFalse Then strErrMsg = "Error #" & Str(Err.Number) & ".   " & Err.Description & vbNewLine & vbNewLine & strErrMsg
+        If bShowErrNumber Then strErrMsg = "Error #" & Str(Err.Number) & ".   " & Err.Description & vbNewLine & vbNewLine & strErrMsg
 
         MsgBox(strErrMsg, MsgBoxStyle.OkOnly, "Error")
         FileClose(objFile)
@@ -654,10 +654,10 @@ ProcessError:
     ''' </summary>
     Sub CalcFlowDurationValues(ByRef arrSortedTimeSeriesData As ArrayList)
         Dim i As Integer
-        Dim nPos As Single
+        Dim sngPos As Single
         Dim nFloor As Integer
         Dim sngRemainder As Single
-        Dim sngUpperFlow, sngLowerFlow, singPos As Single
+        Dim sngUpperFlow, sngLowerFlow, sngStep As Single
         Dim nDataCount As Integer
 
         'resize to eliminate null 'items'
@@ -668,18 +668,18 @@ ProcessError:
 
         ' Example: n = 1998 gives a step of 2, so point 1 sits at position 2.0. A position of 1.5
         ' would give the value halfway between entries 1 and 2.
-        singPos = (nDataCount / 999.0)
+        sngStep = (nDataCount / 999.0)
         arrFlowDurationData(0) = arrSortedTimeSeriesData(0)
         arrFlowDurationData(999) = arrSortedTimeSeriesData(nDataCount - 1)
 
         For i = 1 To 998
             ' Keeps nFloor + 1 inside the list. With fewer than 1000 values, the points that sit
             ' past the last pair of values take the largest value.
-            If i * singPos < (nDataCount - 1) Then
+            If i * sngStep < (nDataCount - 1) Then
                 'within flow-duration graph so use proportion of two adjacent values if N/A.
-                nPos = i * singPos
-                nFloor = Math.Floor(nPos)
-                sngRemainder = nPos - nFloor
+                sngPos = i * sngStep
+                nFloor = Math.Floor(sngPos)
+                sngRemainder = sngPos - nFloor
                 sngUpperFlow = arrSortedTimeSeriesData(nFloor + 1)
                 sngLowerFlow = arrSortedTimeSeriesData(nFloor)
                 arrFlowDurationData(i) = sngLowerFlow + ((sngUpperFlow - sngLowerFlow) * sngRemainder)
