@@ -696,7 +696,7 @@ ProcessError:
     ''' </summary>
     Function CalcStats(ByRef arrSortedTimeSeriesData As ArrayList, ByVal bCalcStats As Boolean, ByRef sDataPeriod As clsOutputOptions.DataPeriod) As String
         Dim i, nDaysBefore1July, nDaysAfter30June As Integer
-        Dim nTSoffset, nTSoffset2 As Integer
+        Dim nTSoffset As Integer
         Dim strErrMsg As String = ""
         Dim sngPartialSum, sngMinFlow, sngKeyFlow As Single
         Dim bFoundFloodStart, bMALFPartYear As Boolean
@@ -1057,7 +1057,7 @@ ProcessError:
     ''' standard deviation of about 0.816.
     ''' </summary>
     Private Sub CalcStdDev()
-        Dim i, sngMean, sngFlow, sngS1, sngS2 As Single
+        Dim sngFlow, sngS1 As Single
         Dim sngVariance As Single
 
         sngS1 = 0
