@@ -374,21 +374,21 @@ Namespace NorleNor
         Private Sub SetSwitchTraceColours()
             Dim colSim As System.Drawing.Color
             Dim colMeas As System.Drawing.Color
-            Dim colDisc As System.Drawing.Color
+            Dim colSimZenvirix As System.Drawing.Color
 
-            ' Switching swaps the colours of the simulated and measured traces. The discrete trace
+            ' Switching swaps the colours of the simulated and measured traces. The irrigated trace
             ' stays blue either way.
             If OutputOptions.bSwitchTraceColours Then
                 colSim = System.Drawing.Color.Green
-                colDisc = System.Drawing.Color.Blue
+                colSimZenvirix = System.Drawing.Color.Blue
                 colMeas = System.Drawing.Color.Red
             Else
                 colSim = System.Drawing.Color.Red
-                colDisc = System.Drawing.Color.Blue
+                colSimZenvirix = System.Drawing.Color.Blue
                 colMeas = System.Drawing.Color.Green
             End If
             If Not frmTimeSeries Is Nothing Then
-                frmTimeSeries.SetTraceColours(colSim, colDisc, colMeas)
+                frmTimeSeries.SetTraceColours(colSim, colSimZenvirix, colMeas)
             End If
         End Sub
 
