@@ -1,7 +1,6 @@
 Option Explicit On
 Imports SMWBM.Common.RainAndEvapFileCheck
 Imports SMWBM.Common
-Imports SMWBM.Common.AveEvapFileClass
 Imports SMWBM.Common.Callbacks
 Imports System.Reflection
 
